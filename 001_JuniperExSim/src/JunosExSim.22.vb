@@ -35,7 +35,7 @@ Partial Public Class JunosExSim
         Dim strCmdPath As String
         oblcmd = New OleDbCommand("SELECT * From commands3 WHERE commands3.command like '" & end_cmd & "' and ref in" & _
                                   "(SELECT commands2.cmd_index  From commands2 WHERE commands2.cmd_index like '" & cmdindex(2) & "' and ref in" & _
-                                  "(select commands1.cmd_index from commands1 where commands1.cmd_index like '" & cmdindex(1) & "')) ", econ)
+                                  "(select commands1.cmd_index from commands1 where commands1.cmd_index like '" & cmdindex(1) & "')) ", con)
 
         precmddat = oblcmd.ExecuteReader
         If precmddat.HasRows() Then

@@ -82,7 +82,7 @@ Partial Public Class JunosExSim
                 match_check = False
                 temp_string = test_ip_add(i)
                 For j = 1 To Len(test_ip_add(i))
-                    char_val = Left(temp_string, 1)
+                    char_val = Strings.Left(temp_string, 1)
                     int_val = Asc(char_val)
                     If int_val >= 48 And int_val <= 57 Then
                         str_bool = True
@@ -90,7 +90,7 @@ Partial Public Class JunosExSim
                         str_bool = False
                         Exit For
                     End If
-                    temp_string = Right(temp_string, Len(temp_string) - 1)
+                    temp_string = Strings.Right(temp_string, Len(temp_string) - 1)
                 Next
                 If str_bool = True Then
                     ' The octet string is converted to a number here. Only digit-only octets reach
@@ -116,7 +116,7 @@ Partial Public Class JunosExSim
             ping_host = False
             temp_string = identifier_value
             For j = 1 To Len(identifier_value)
-                char_val = Left(temp_string, 1)
+                char_val = Strings.Left(temp_string, 1)
                 int_val = Asc(char_val)
                 If (int_val >= 48 And int_val <= 57) Or (int_val >= 65 And int_val <= 90) Or (int_val >= 97 And int_val <= 122) Then
                     str_bool = True
@@ -124,7 +124,7 @@ Partial Public Class JunosExSim
                     str_bool = False
                     Exit For
                 End If
-                temp_string = Right(temp_string, Len(temp_string) - 1)
+                temp_string = Strings.Right(temp_string, Len(temp_string) - 1)
             Next
 
             'here i have taken only 10 as for the device name length but can be varied 
@@ -289,7 +289,7 @@ Partial Public Class JunosExSim
         Dim char_val As String
         test_string = identifier_value
         For i = 1 To Len(identifier_value)
-            char_val = Left(test_string, 1)
+            char_val = Strings.Left(test_string, 1)
             x_num = Asc(char_val)
             If x_num >= 48 And x_num <= 57 Then
                 return_value = True
@@ -297,7 +297,7 @@ Partial Public Class JunosExSim
                 return_value = False
                 Exit For
             End If
-            test_string = Right(test_string, Len(test_string) - 1)
+            test_string = Strings.Right(test_string, Len(test_string) - 1)
         Next
         Return return_value
     End Function
