@@ -1,0 +1,47 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Hosts the simulator as the example program does and types into its console the way a user
+''' does: each key goes through the console text box's own key handling, Enter included.
+''' </summary>
+Public Class SimConsole
+    Implements IDisposable
+
+    Public ReadOnly Host As New Form
+    Public ReadOnly Sim As New JuniperExSim.JunosExSim
+
+    Public Sub New()
+        Sim.Dock = DockStyle.Fill
+        Host.Controls.Add(Sim)
+        Host.Show()
+        ' SendKeys types into the window that has the X input focus, as it does for a user.
+        Process.Start("xdotool", "windowfocus --sync " & Host.Handle.ToInt64()).WaitForExit()
+        Sim.get_applicationpath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c)
+        Sim.initialize_controls_variables()
+        Pump()
+    End Sub
+
+    ''' <summary>Types the text; "~" in it is Enter, and keys such as {TAB} are written as SendKeys writes them.</summary>
+    Public Sub Type(keys As String)
+        SendKeys.SendWait(keys)
+        Pump()
+    End Sub
+
+    Public ReadOnly Property Text As String
+        Get
+            Return Sim.copytofile()
+        End Get
+    End Property
+
+    ' Lets the console handle the keys that the simulator queues itself (it sends {BACKSPACE} and {END}).
+    Private Sub Pump()
+        For i As Integer = 1 To 20
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Host.Dispose()
+    End Sub
+End Class
