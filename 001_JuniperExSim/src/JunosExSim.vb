@@ -43,6 +43,7 @@ Partial Public Class JunosExSim
         '
         'txtconsole
         '
+        Me.txtconsole.AcceptsTab = True
         Me.txtconsole.Dock = System.Windows.Forms.DockStyle.Fill
         Me.txtconsole.Font = New System.Drawing.Font("Courier New", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtconsole.Location = New System.Drawing.Point(3, 3)

@@ -128,8 +128,8 @@ Public Class frmnetdgm
         Dim strseldevsysname As String = ""
 
         gblnnetdgmclose = False ' flag whether netdgm window is closed
-        'load the network diagram from its file path
-        picnetdgm.Load(ndgmpath)
+        'load the network diagram from its file path (the image loader does not map "\" to "/" under Mono)
+        picnetdgm.Load(ndgmpath.Replace("\"c, Path.DirectorySeparatorChar))
 
         If strjfilepath <> "" Then 'Make an entry and save to table only when juniper test file is loaded
             fetchdevcoord_savetotable()

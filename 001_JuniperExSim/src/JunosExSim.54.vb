@@ -1,0 +1,18 @@
+Partial Public Class JunosExSim
+    Inherits System.Windows.Forms.UserControl
+
+    ''' <summary>
+    ''' txtconsole_KeyPress completes the word on Tab and then removes the Tab character with a
+    ''' queued {BACKSPACE}, as the Windows edit control types it after the key press. The Mono text
+    ''' box types it before the key press, or not at all once the key is handled, so here the Tab is
+    ''' typed after the key press unless the text box has already done so.
+    ''' </summary>
+    Private Sub txtconsole_TabKeyDown(sender As Object, e As KeyEventArgs) Handles txtconsole.KeyDown
+        If e.KeyCode = Keys.Tab Then
+            e.Handled = True
+            txtconsole.BeginInvoke(New MethodInvoker(Sub()
+                                                         If Not txtconsole.Text.EndsWith(vbTab) Then txtconsole.SelectedText = vbTab
+                                                     End Sub))
+        End If
+    End Sub
+End Class
