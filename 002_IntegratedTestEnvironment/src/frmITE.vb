@@ -919,6 +919,8 @@ Public Class frmITE
         dynamicTable.ColumnCount = 6
         dynamicTable.RowCount = ExNum
         dynamicTable.Dock = DockStyle.Fill
+        dynamicTable.ColumnStyles.Clear()
+        dynamicTable.RowStyles.Clear()
         dynamicTable.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 40))
         dynamicTable.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 65))
         dynamicTable.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 28))
@@ -1311,6 +1313,6 @@ Public Class frmITE
     Private Sub frmITE_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Dim filePath As String = App_path1() & "\User" & "\DataFile.txt"
         IO.File.Delete(filePath)
-        Application.Exit()
+        If e.CloseReason <> CloseReason.ApplicationExitCall Then Application.Exit()
     End Sub
 End Class
