@@ -2,16 +2,37 @@ Partial Public Class JunosExSim
     Inherits System.Windows.Forms.UserControl
 
     ''' <summary>
-    ''' txtconsole_KeyPress completes the word on Tab and then removes the Tab character with a
-    ''' queued {BACKSPACE}, as the Windows edit control types it after the key press. The Mono text
-    ''' box types it before the key press, or not at all once the key is handled, so here the Tab is
-    ''' typed after the key press unless the text box has already done so.
+    ''' The Windows edit control acts on Tab, Backspace and Enter after the KeyPress event, and
+    ''' txtconsole_KeyPress relies on that: it stops Backspace at the prompt by making the box
+    ''' read-only, and removes a typed Tab or line break again with a queued {BACKSPACE}. The Mono
+    ''' text box acts on Tab and Backspace before KeyPress (or not at all once the key is handled),
+    ''' and types Enter as a bare line feed. So here these keys are applied after KeyPress as the
+    ''' edit control applies them, unless the text box has already done so.
     ''' </summary>
-    Private Sub txtconsole_TabKeyDown(sender As Object, e As KeyEventArgs) Handles txtconsole.KeyDown
+    Private Sub txtconsole_KeyDownAfterKeyPress(sender As Object, e As KeyEventArgs) Handles txtconsole.KeyDown
+        Dim textlength As Integer = txtconsole.TextLength
         If e.KeyCode = Keys.Tab Then
             e.Handled = True
             txtconsole.BeginInvoke(New MethodInvoker(Sub()
                                                          If Not txtconsole.Text.EndsWith(vbTab) Then txtconsole.SelectedText = vbTab
+                                                     End Sub))
+        ElseIf e.KeyCode = Keys.Back Then
+            e.Handled = True
+            txtconsole.BeginInvoke(New MethodInvoker(Sub()
+                                                         If txtconsole.TextLength <> textlength Or txtconsole.ReadOnly Then Exit Sub
+                                                         If txtconsole.SelectionLength = 0 And txtconsole.SelectionStart > 0 Then
+                                                             Dim charcount As Integer = If(txtconsole.Text.Substring(0, txtconsole.SelectionStart).EndsWith(vbCrLf), 2, 1)
+                                                             txtconsole.Select(txtconsole.SelectionStart - charcount, charcount)
+                                                         End If
+                                                         txtconsole.SelectedText = ""
+                                                     End Sub))
+        ElseIf e.KeyCode = Keys.Enter Then
+            txtconsole.BeginInvoke(New MethodInvoker(Sub()
+                                                         Dim caret As Integer = txtconsole.SelectionStart
+                                                         If caret > 0 AndAlso txtconsole.Text(caret - 1) = vbLf AndAlso (caret = 1 OrElse txtconsole.Text(caret - 2) <> vbCr) Then
+                                                             txtconsole.Select(caret - 1, 1)
+                                                             txtconsole.SelectedText = vbCrLf
+                                                         End If
                                                      End Sub))
         End If
     End Sub
