@@ -36,4 +36,14 @@ Partial Public Class JunosExSim
                                                      End Sub))
         End If
     End Sub
+
+    ''' <summary>
+    ''' After the caret was moved with the keyboard, the Mono text box extends the selection from the
+    ''' caret when SelectionStart is set, where the edit control starts a new one; txtconsole_KeyDown
+    ''' selects the console text that way to recall a command on Up and Down. A selection of no
+    ''' characters at the caret, made once the key has moved it, starts it anew.
+    ''' </summary>
+    Private Sub txtconsole_KeyUp(sender As Object, e As KeyEventArgs) Handles txtconsole.KeyUp
+        If e.KeyCode = Keys.Up Or e.KeyCode = Keys.Down Or e.KeyCode = Keys.End Then txtconsole.Select(txtconsole.SelectionStart, 0)
+    End Sub
 End Class

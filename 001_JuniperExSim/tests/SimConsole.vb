@@ -23,8 +23,12 @@ Public Class SimConsole
 
     ''' <summary>Types the text; "~" in it is Enter, and keys such as {TAB} are written as SendKeys writes them.</summary>
     Public Sub Type(keys As String)
-        SendKeys.SendWait(keys)
-        Pump()
+        ' One key at a time, as a user types: the simulator queues keys of its own after some keys.
+        ' Under Mono, SendKeys types "?" and a double quote without Shift.
+        For Each key As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(keys.Replace("?", "+/").Replace("""", "+'"), "[+^%]?({[^}]+}|.)")
+            SendKeys.SendWait(key.Value)
+            Pump()
+        Next
     End Sub
 
     Public ReadOnly Property Text As String
@@ -35,9 +39,9 @@ Public Class SimConsole
 
     ' Lets the console handle the keys that the simulator queues itself (it sends {BACKSPACE} and {END}).
     Private Sub Pump()
-        For i As Integer = 1 To 20
+        For i As Integer = 1 To 10
             Application.DoEvents()
-            Threading.Thread.Sleep(5)
+            Threading.Thread.Sleep(2)
         Next
     End Sub
 
