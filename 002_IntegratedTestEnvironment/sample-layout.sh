@@ -28,6 +28,7 @@ exam "JN0-102(JNCIA)" JNCIA.url JNCIASim JNCIASim.exe http://127.0.0.1:8765/home
 exam "SY0-301(Security+)" SecurityPlus.url SecPlusSim SecPlusSim.exe http://127.0.0.1:8765/home/SY0-301.html
 cp "$standin" "$exe_dir/explorer.exe"
 cp "$standin" /msiexec.exe
+chmod +x "$exe_dir/explorer.exe" /msiexec.exe   # Mono looks for a program without a path by its x bit
 
 rm -rf "$setup"
 mkdir -p "$setup/User" "$setup/JN0-102(JNCIA)/JNCIASim/user"

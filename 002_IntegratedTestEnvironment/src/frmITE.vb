@@ -541,7 +541,7 @@ Public Class frmITE
         Dim fileN As String = ""
         Dim Latestchecker As String = ""
         Dim Curchecker As String = ""
-        Dim XmlUrl As String = "https://www.dalnofen.com/CE-Updates/SE/productinfo2.xml"
+        Dim XmlUrl As String = My.Settings.ExamUpdatesUrl
         fileN = App_path1() & "\productinfo2.xml"
         Dim product1 As String = ExamNum
         Dim FileTitile As System.Diagnostics.FileVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(Trim(val))
@@ -996,13 +996,13 @@ Public Class frmITE
     End Sub
     Private Sub frmITE_Load(sender As Object, e As EventArgs) Handles Me.Load
         StartApp()
-
+        ITECheckUpdate()
 
     End Sub
     Private Sub ITECheckUpdate()
 
         Dim path As String = App_path1() & "\ITE.xml"
-        Dim url1 As String = "https://dalnofen.com/CE-Updates/ITE.xml"
+        Dim url1 As String = My.Settings.ITEUpdateUrl
         Dim vProduct As String = ""
         Dim vVersion As String = ""
         Dim vUrl As String = ""
