@@ -323,7 +323,7 @@ Partial Public Class JunosExSim
         Dim j As Integer
         Dim old_area As Integer = -1
         dms_cmd = New OleDbCommand("select distinct area_num from area_pmt inner join dev_names on dev_names.dev_num =area_pmt.dev_num where dev_names.dev_name = ?", con)
-        dms_cmd.Parameters.AddWithValue("@dev_name", system_device & " ")
+        dms_cmd.Parameters.AddWithValue("@dev_name", system_device)
         dms_reader = dms_cmd.ExecuteReader
         i = 0
         ' Area grows by one slot after every read, so it ends one longer than the number of areas
