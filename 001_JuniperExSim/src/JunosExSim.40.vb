@@ -220,7 +220,7 @@ Partial Public Class JunosExSim
                         If telnet_session = True Then
                             telnet_session = False : user_device = tel_from_use_dev
                             system_device = tel_from_sys_dev : user_host = "user" & "@" & user_device
-                            prompt = ">" : cli_prompt = user_host & prompt
+                            prompt = ">" : cli_prompt = user_host & prompt : fetch_deviceused_index()
                             cmd_status = "Connection closed."
                             Dim command2 = New OleDbCommand("delete from userlogin_info where user_name=?", con)
                             command2.Parameters.AddWithValue("?", tel_from_sys_dev)

@@ -59,10 +59,11 @@ Partial Public Class JunosExSim
         user_host = "user@" & tel_host
         prompt = ">"
         cli_prompt = user_host & prompt
-        Dim tel_from_use_dev_tbl_key As String = tel_from_use_dev
+        fetch_deviceused_index()
+        Dim tel_from_use_dev_tbl_key As String = tel_from_sys_dev
         Dim time_info = Now.ToString("HH:mm:ss")
         cmd = New OleDb.OleDbCommand("select interface_details_pmt.interface_ip,interface_details_pmt.next_dev from interface_details_pmt inner join dev_names on interface_details_pmt.dev_num=dev_names.dev_num where dev_names.dev_name=?", con)
-        cmd.Parameters.AddWithValue("?", If(tel_from_use_dev, ""))
+        cmd.Parameters.AddWithValue("?", If(tel_from_sys_dev, ""))
         dr1 = cmd.ExecuteReader
         ' This picks the source device's interface whose next device is the telnet host. If no row
         ' matches, the last interface read is used, and if the device has no interfaces the value
@@ -83,7 +84,7 @@ Partial Public Class JunosExSim
             tel_from_dev_name_num = dr1(0)
             tel_from_dev_name = dr1(1)
         End If
-        ' This logs the login with the previous device's user name, the 24-hour time only (for
+        ' This logs the login with the previous device's system name, the 24-hour time only (for
         ' example 14:05:09, with no date), the source interface address and the target's dev_num.
         ' dev_num is 0 when the host was not found.
         cmd = New OleDb.OleDbCommand("insert into userlogin_info (user_name,time_info,tty_from,ref) values (?,?,?,?)", con)
