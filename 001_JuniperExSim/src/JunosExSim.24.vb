@@ -442,7 +442,6 @@ Partial Public Class JunosExSim
         If ping_res_display Then
             cmd_status = "64 bytes from " & des_ip & " :  icmp_seq=0 ttl=253 time=1.028 ms"
             tel_dot_num = tel_dot_num - 1
-            ping_res_display = False
             ' des_ip is cleared once the reply is shown, so the next command starts without a
             ' destination.
             des_ip = ""
