@@ -15,4 +15,14 @@ Partial Public Class JunosExSim
                                                      End Sub))
         End If
     End Sub
+
+    ''' <summary>
+    ''' The console text is rebuilt by replacing the whole selection after every command. The Mono
+    ''' text box miscounts its length across such replacements and, once its count passes MaxLength
+    ''' (32767 by default), refuses every typed character although the console holds only a few
+    ''' thousand (seen after about a dozen answers). Lifting the limit keeps the console typeable.
+    ''' </summary>
+    Private Sub txtconsole_MaxLengthHandleCreated(sender As Object, e As EventArgs) Handles txtconsole.HandleCreated
+        txtconsole.MaxLength = Integer.MaxValue
+    End Sub
 End Class

@@ -71,6 +71,16 @@ Public Class OperationalTests
     End Sub
 
     <Fact>
+    Public Sub ConsoleStaysTypeableAfterLongAnswers()
+        Using c = StartLab()
+            For i As Integer = 1 To 4
+                Run(c, "show configuration")
+            Next
+            Assert.Contains("model: M10i", Run(c, "show version"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PingRunsUntilCtrlCAndFailsWhereNoPathLeads()
         Using c = StartLab()
             Assert.EndsWith("64 bytes from 10.0.12.2 :  icmp_seq=0 ttl=253 time=1.028 ms" & vbCrLf, Run(c, "ping 10.0.12.2"))
