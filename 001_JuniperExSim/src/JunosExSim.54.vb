@@ -46,4 +46,14 @@ Partial Public Class JunosExSim
     Private Sub txtconsole_KeyUp(sender As Object, e As KeyEventArgs) Handles txtconsole.KeyUp
         If e.KeyCode = Keys.Up Or e.KeyCode = Keys.Down Or e.KeyCode = Keys.End Then txtconsole.Select(txtconsole.SelectionStart, 0)
     End Sub
+
+    ''' <summary>
+    ''' The console text is rebuilt by replacing the whole selection after every command. The Mono
+    ''' text box miscounts its length across such replacements and, once its count passes MaxLength
+    ''' (32767 by default), refuses every typed character although the console holds only a few
+    ''' thousand (seen after about a dozen answers). Lifting the limit keeps the console typeable.
+    ''' </summary>
+    Private Sub txtconsole_MaxLengthHandleCreated(sender As Object, e As EventArgs) Handles txtconsole.HandleCreated
+        txtconsole.MaxLength = Integer.MaxValue
+    End Sub
 End Class
