@@ -169,6 +169,7 @@ Partial Public Class JunosExSim
         txtconsole.Focus()
 
         mode = "om"
+        telnet_session = False
         config_modified = False
         config_load = False
         blnCommited = False

@@ -57,7 +57,7 @@ Public Class LabTests
                                CType(Find(diagram, "butselexit"), Button).PerformClick()
                            End Sub)
             Assert.Equal(New Size(480, 220), picture.Size)
-            Assert.StartsWith("Lab 1: R1 (J2350)", description)
+            Assert.StartsWith("Lab 1: R1 (M10i)", description)
             Assert.Equal("R1,SW1,R2", devices)
             Assert.Equal("SW1,Interface: ge-0/0/0,IP Address: 10.0.12.2,Mask Address: 24,Interface: ge-0/0/1,IP Address: 10.0.23.2,Mask Address: 24,Interface: ge-0/0/2,IP Address: UA,Mask Address: UA", details)
             Assert.EndsWith("user@R1>" & vbCrLf & "user@SW1>", c.Text)
