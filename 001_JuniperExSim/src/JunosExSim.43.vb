@@ -320,7 +320,7 @@ Partial Public Class JunosExSim
             End If
         ElseIf commands(1) <> "" And commands(2) = "l3-interface" Then
             If check_vlanname_exists(commands(1)) = False Then
-                con1 = New OleDbCommand("insert into vlan_details_temp(vlan_name,l3_interface,dev_ref)values(?,?,?)", con)
+                con1 = New OleDbCommand("insert into vlan_details_temp(vlan_name,l3interface,dev_ref)values(?,?,?)", con)
                 con1.Parameters.AddWithValue("@vlan_name", commands(1))
                 con1.Parameters.AddWithValue("@l3_interface", commands(3))
                 con1.Parameters.AddWithValue("@dev_ref", dev_num)

@@ -182,7 +182,6 @@ Partial Public Class JunosExSim
     ''' </summary>
     Private Function up_check(ByVal cmd_typed As String) As Boolean
         cmd_status = "Cannot move to the required level"
-        up_config = True
         Dim temp As String
         Dim tempcommands() As String
         Dim cmnds() As String
