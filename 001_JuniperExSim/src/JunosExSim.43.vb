@@ -67,7 +67,7 @@ Partial Public Class JunosExSim
         FileOpen(outfile, gstrpath & "\jconfig_tmp1.jcf", OpenMode.Output)
         Do While Not (EOF(infile))
             inputline = LineInput(infile)
-            If inputline = inscommentline Then
+            If inputline = "Begin " & system_device Then
                 PrintLine(outfile, inputline)
                 Do While Not EOF(infile)
                     inputline = LineInput(infile)
@@ -158,6 +158,8 @@ Partial Public Class JunosExSim
                         PrintLine(outfile, inputline)
                     End If
                 Loop
+            Else
+                PrintLine(outfile, inputline)
             End If
         Loop
         FileClose(infile)
