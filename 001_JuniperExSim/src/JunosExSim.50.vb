@@ -417,7 +417,6 @@ Partial Public Class JunosExSim
         Next counter
 
         cmd_typed = Replace(cmd_typed, "'", "''")
-        cmd_typed = Replace(cmd_typed, "[", "''")
         ' In operational mode the first word becomes "omcmd" before the path check.
         If mode = "om" Then
             cmd_typed = "omcmd " & cmd_typed
