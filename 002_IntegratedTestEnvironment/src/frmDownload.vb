@@ -1,6 +1,6 @@
 Imports System.IO
 Imports System.Net
-Imports System.ComponentModel
+Imports System.Threading
 
 ' Downloads url into the download folder beside the program when shown, with progress and Cancel.
 ' After ShowDialog: usrresp = True when the download was cancelled or failed; otherwise
@@ -9,7 +9,8 @@ Public Class frmDownload
     Public url As String = ""
     Public usrresp As Boolean = False
     Public DwCancel As Boolean = False
-    Private WithEvents client As WebClient
+    Private request As WebRequest
+    Private worker As Thread
     Private target As String = ""
 
     ' The default instance is shown again for each download, so each showing starts one.
@@ -20,55 +21,74 @@ Public Class frmDownload
         ProgressBar1.Value = 0
         lblStatus.Text = "Downloading " & url
         Try
+            Dim address As New Uri(Trim(url))
             Dim folder As String = Path.Combine(My.Application.Info.DirectoryPath, "download")
             Directory.CreateDirectory(folder)
-            Dim address As New Uri(Trim(url))
             target = Path.Combine(folder, Path.GetFileName(address.LocalPath))
             System.Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
-            client = New WebClient
-            client.DownloadFileAsync(address, target)
+            request = WebRequest.Create(address)
+            worker = New Thread(AddressOf Transfer)
+            worker.IsBackground = True
+            worker.Start()
         Catch ex As Exception
-            Me.BeginInvoke(New Action(Sub() Finish(False, ex.Message)))
+            Me.BeginInvoke(New Action(Of String)(AddressOf Finish), ex.Message)
         End Try
     End Sub
 
-    Private Sub client_DownloadProgressChanged(sender As Object, e As DownloadProgressChangedEventArgs) Handles client.DownloadProgressChanged
-        ProgressBar1.Value = Math.Max(0, Math.Min(100, e.ProgressPercentage))
-        lblStatus.Text = "Downloaded " & (e.BytesReceived \ 1024) & " KB of " & (e.TotalBytesToReceive \ 1024) & " KB"
+    ' Runs off the window's thread; stops when DwCancel is set, and hands the outcome to the window.
+    Private Sub Transfer()
+        Dim errorText As String = ""
+        Try
+            Using response As WebResponse = request.GetResponse(), body As Stream = response.GetResponseStream(), _
+                  file As New FileStream(target, FileMode.Create, FileAccess.Write)
+                Dim total As Long = response.ContentLength
+                Dim done As Long = 0
+                Dim buffer(65535) As Byte
+                Dim count As Integer = body.Read(buffer, 0, buffer.Length)
+                Do While count > 0 And Not DwCancel
+                    file.Write(buffer, 0, count)
+                    done = done + count
+                    Me.BeginInvoke(New Action(Of Long, Long)(AddressOf ShowProgress), done, total)
+                    count = body.Read(buffer, 0, buffer.Length)
+                Loop
+            End Using
+        Catch ex As Exception
+            errorText = ex.Message
+        End Try
+        If Not DwCancel Then Me.BeginInvoke(New Action(Of String)(AddressOf Finish), errorText)
     End Sub
 
-    Private Sub client_DownloadFileCompleted(sender As Object, e As AsyncCompletedEventArgs) Handles client.DownloadFileCompleted
-        If e.Cancelled Or DwCancel Then
-            Finish(False, "")
-        ElseIf e.Error IsNot Nothing Then
-            Finish(False, e.Error.Message)
-        Else
-            Finish(True, "")
-        End If
+    Private Sub ShowProgress(ByVal done As Long, ByVal total As Long)
+        If total > 0 Then ProgressBar1.Value = CInt(Math.Min(100, done * 100 \ total))
+        lblStatus.Text = "Downloaded " & (done \ 1024) & " KB" & If(total > 0, " of " & (total \ 1024) & " KB", "")
     End Sub
 
-    Private Sub Finish(ByVal done As Boolean, ByVal errorText As String)
-        client = Nothing
-        If done Then
+    Private Sub Finish(ByVal errorText As String)
+        If DwCancel Then Exit Sub
+        worker = Nothing
+        If errorText = "" Then
             frmITE.SLink = target
+            usrresp = False
         Else
-            If target <> "" And File.Exists(target) Then File.Delete(target)
-            If errorText <> "" Then MsgBox("Download failed: " & errorText, MsgBoxStyle.Critical, "Download")
+            If target <> "" AndAlso File.Exists(target) Then File.Delete(target)
+            MsgBox("Download failed: " & errorText, MsgBoxStyle.Critical, "Download")
+            usrresp = True
         End If
-        usrresp = Not done
-        If Me.Visible And Not DwCancel Then Me.Close()
+        Me.Close()
     End Sub
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
         Me.Close()
     End Sub
 
-    ' Closing the dialog while the file is on its way cancels the download.
+    ' Closing the dialog while the file is on its way cancels the download and removes the part fetched.
     Private Sub frmDownload_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If client IsNot Nothing Then
-            DwCancel = True
-            usrresp = True
-            client.CancelAsync()
-        End If
+        If worker Is Nothing Then Exit Sub
+        DwCancel = True
+        usrresp = True
+        request.Abort()
+        worker.Join()
+        worker = Nothing
+        If File.Exists(target) Then File.Delete(target)
     End Sub
 End Class

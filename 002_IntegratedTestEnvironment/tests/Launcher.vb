@@ -24,6 +24,12 @@ Public Class SampleLayout
         Environment.SetEnvironmentVariable("STANDIN_LOG", StandInLog)
         server = Bash("exec python3 -m http.server 8765 --bind 127.0.0.1 --directory ../update-server >/dev/null 2>&1")
         Launcher.WaitUntil(Function() Fetch("http://127.0.0.1:8765/CE-Updates/ITE.xml"))
+        ' The launcher runs in this domain, where Mono's settings provider reads no config file of
+        ' ours (it takes the entry assembly's, and there is none): its update addresses are pointed
+        ' at the local server here, as the config that sample-layout.sh writes does in a run.
+        Dim settings As Configuration.ApplicationSettingsBase = GetType(frmITE).Assembly.GetType("IntegratedTestEnvironment.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        settings("ExamUpdatesUrl") = "http://127.0.0.1:8765/CE-Updates/SE/productinfo2.xml"
+        settings("ITEUpdateUrl") = "http://127.0.0.1:8765/CE-Updates/ITE.xml"
     End Sub
 
     Public Shared Function Bash(command As String) As Process
@@ -119,6 +125,12 @@ Public Class Launcher
         Act(Sub() button.PerformClick())
     End Sub
 
+    ' Brings a tab to the front, as a click on it does: a button is clicked only when it shows.
+    Public Sub ShowTab(index As Integer)
+        Dim tabs As TabControl = Find("TabControl1")
+        OnUi(Sub() tabs.SelectedIndex = index)
+    End Sub
+
     Public Sub ClickMenu(name As String)
         Dim item As ToolStripItem = OnUi(Function() Form.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)() _
                                              .SelectMany(Function(m) m.DropDownItems.Cast(Of ToolStripItem)()).First(Function(i) i.Name = name))
@@ -146,12 +158,15 @@ Public Class Launcher
     Public Sub ClickInRow(table As TableLayoutPanel, examNo As String, prefix As String)
         Dim control As Control = InRow(table, examNo, prefix)
         If TypeOf control Is LinkLabel Then
-            Dim link As LinkLabel = control
-            Dim onLinkClicked As MethodInfo = GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.Instance Or BindingFlags.NonPublic)
-            Act(Sub() onLinkClicked.Invoke(link, New Object() {New LinkLabelLinkClickedEventArgs(link.Links(0))}))
+            ClickLink(control)
         Else
             Act(Sub() CType(control, Button).PerformClick())
         End If
+    End Sub
+
+    Public Sub ClickLink(link As LinkLabel)
+        Dim onLinkClicked As MethodInfo = GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Act(Sub() onLinkClicked.Invoke(link, New Object() {New LinkLabelLinkClickedEventArgs(link.Links(0))}))
     End Sub
 
     Public Function OpenForm(typeName As String) As Form
