@@ -12,6 +12,6 @@ bash "$here/sample-layout.sh" "$out"
 python3 -m http.server 8765 --bind 127.0.0.1 --directory "$out/../update-server" >/dev/null 2>&1 &
 server=$!
 trap 'kill $server 2>/dev/null' EXIT
-until (exec 3<>/dev/tcp/127.0.0.1/8765) 2>/dev/null; do sleep 0.2; done
+for i in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/8765) 2>/dev/null && break; sleep 0.2; done
 cd "$out"
 MONO_IOMAP=all mono IntegratedTestEnvironment.exe "$@"
