@@ -14,12 +14,20 @@ Public Class DownloadAndUpdateTests
     End Function
 
     <Fact>
-    Public Sub J5_CheckUpdatesComparesTheServersVersionWithTheInstallersFileVersion()
+    Public Sub J5_CheckUpdatesComparesTheServersVersionWithTheInstallers_NoUpdatesWhenTheServerIsAway()
         Using app As New Launcher()
             app.ClickInRow(app.Form.dynamicTable, "JN0-102", "Up")
             Assert.Equal("Updates Available: Updates available", app.Answer("OK"))
             app.ClickInRow(app.Form.dynamicTable, "SY0-301", "Up")
             Assert.Equal("No Updates Available: No updates available", app.Answer("OK"))
+            Dim address As String = SampleLayout.Settings("ExamUpdatesUrl")
+            Try
+                SampleLayout.Settings("ExamUpdatesUrl") = "http://127.0.0.1:1/CE-Updates/SE/productinfo2.xml"
+                app.ClickInRow(app.Form.dynamicTable, "JN0-102", "Up")
+                Assert.Equal("No Updates: No updates available", app.Answer("OK"))
+            Finally
+                SampleLayout.Settings("ExamUpdatesUrl") = address
+            End Try
         End Using
     End Sub
 

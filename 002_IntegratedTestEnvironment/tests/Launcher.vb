@@ -27,10 +27,15 @@ Public Class SampleLayout
         ' The launcher runs in this domain, where Mono's settings provider reads no config file of
         ' ours (it takes the entry assembly's, and there is none): its update addresses are pointed
         ' at the local server here, as the config that sample-layout.sh writes does in a run.
-        Dim settings As Configuration.ApplicationSettingsBase = GetType(frmITE).Assembly.GetType("IntegratedTestEnvironment.My.MySettings").GetProperty("Default").GetValue(Nothing)
-        settings("ExamUpdatesUrl") = "http://127.0.0.1:8765/CE-Updates/SE/productinfo2.xml"
-        settings("ITEUpdateUrl") = "http://127.0.0.1:8765/CE-Updates/ITE.xml"
+        Settings("ExamUpdatesUrl") = "http://127.0.0.1:8765/CE-Updates/SE/productinfo2.xml"
+        Settings("ITEUpdateUrl") = "http://127.0.0.1:8765/CE-Updates/ITE.xml"
     End Sub
+
+    Public Shared ReadOnly Property Settings As Configuration.ApplicationSettingsBase
+        Get
+            Return GetType(frmITE).Assembly.GetType("IntegratedTestEnvironment.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        End Get
+    End Property
 
     Public Shared Function Bash(command As String) As Process
         Return Process.Start(New ProcessStartInfo("bash", "-c '" & command.Replace("'", "'\''") & "'") With {.UseShellExecute = False, .WorkingDirectory = Folder})
