@@ -10,25 +10,12 @@ Public Class ConfigurationTests
     ' Network diagram > select and exit. Then "configure".
     Private Shared Function Open(Optional device As String = "R1") As SimConsole
         Dim c As New SimConsole
-        ' Mono's TextBox counts each replaced selection towards MaxLength and the console rewrites
-        ' its whole text for every answer, so after a few dozen lines it takes no more keys.
-        CType(c.Sim.Controls(0).Controls(0), TextBox).MaxLength = 0
         c.Sim.load_configfile("lab1.jcf")
         If device <> "R1" Then
-            Dim pick As New Timer With {.Interval = 50}
-            AddHandler pick.Tick, Sub()
-                                      For Each f As Form In Application.OpenForms
-                                          If f.Name = "frmnetdgm" Then
-                                              pick.Stop()
-                                              f.Controls.Find("CboDevicelist", True)(0).Text = device
-                                              CType(f.Controls.Find("butselexit", True)(0), Button).PerformClick()
-                                              Exit For
-                                          End If
-                                      Next
-                                  End Sub
-            pick.Start()
-            c.Sim.load_exhibit()
-            Process.Start("xdotool", "windowfocus --sync " & c.Host.Handle.ToInt64()).WaitForExit()
+            c.Diagram(Sub(diagram)
+                          diagram.Controls.Find("CboDevicelist", True)(0).Text = device
+                          CType(diagram.Controls.Find("butselexit", True)(0), Button).PerformClick()
+                      End Sub)
         End If
         c.Type("~")
         c.Type("configure~")
@@ -325,10 +312,10 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub CommitMakesTheCandidateActive()
         Using c = Open()
-            Enter(c, "set interfaces ge-0/0/1 unit 0 family inet address 10.0.13.1/24")
-            Assert.DoesNotContain("10.0.13.1", Enter(c, "run show interfaces terse"))
+            Enter(c, "set interfaces ge-0/0/1 unit 0 family inet address 10.0.14.1/24")
+            Assert.DoesNotContain("10.0.14.1", Enter(c, "run show interfaces terse"))
             Assert.Contains("commit complete", Enter(c, "commit"))
-            Assert.Contains("10.0.13.1", Enter(c, "run show interfaces terse"))
+            Assert.Contains("10.0.14.1", Enter(c, "run show interfaces terse"))
         End Using
     End Sub
 
@@ -381,7 +368,7 @@ Public Class ConfigurationTests
             Assert.Contains("syntax error, expecting <identifier>.", Enter(c, "set interfaces ge-0/0/1 unit 0 family inet address 10.0.300.1/24"))
             Assert.Equal(before, WorkingFile())
             Enter(c, "commit")
-            Assert.Matches("ge-0/0/1 +up +up +inet +UA", Enter(c, "run show interfaces terse"))
+            Assert.Matches("ge-0/0/1 +up +up +inet +10\.0\.13\.1 ", Enter(c, "run show interfaces terse"))
         End Using
     End Sub
 End Class

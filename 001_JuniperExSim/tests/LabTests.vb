@@ -10,20 +10,6 @@ Public Class LabTests
         Return c
     End Function
 
-    ' Opens the network diagram as the host does and lets a user act on it once it is shown.
-    Private Shared Sub WithDiagram(c As SimConsole, user As Action(Of Form))
-        Dim timer As New Timer With {.Interval = 50}
-        AddHandler timer.Tick, Sub()
-                                   Dim diagram As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Name = "frmnetdgm")
-                                   If diagram Is Nothing OrElse Not diagram.Visible Then Exit Sub
-                                   timer.Stop()
-                                   user(diagram)
-                               End Sub
-        timer.Start()
-        c.Sim.load_exhibit()
-        timer.Dispose()
-    End Sub
-
     Private Shared Function Find(form As Form, name As String) As Control
         Return form.Controls.Find(name, True)(0)
     End Function
@@ -46,7 +32,7 @@ Public Class LabTests
     Public Sub DiagramShowsTheLabAndSelectAndExitSwitchesTheDevice()
         Using c = LabLoaded()
             Dim picture As Image = Nothing, description As String = "", devices As String = "", details As String = ""
-            WithDiagram(c, Sub(diagram)
+            c.Diagram(Sub(diagram)
                                picture = CType(Find(diagram, "picnetdgm"), PictureBox).Image
                                description = Find(diagram, "txtNetDesc").Text
                                Dim list As ComboBox = Find(diagram, "CboDevicelist")
@@ -67,10 +53,10 @@ Public Class LabTests
     <Fact>
     Public Sub ClickOnADevicePanelSelectsItAndCloseChangesNothing()
         Using c = LabLoaded()
-            WithDiagram(c, Sub(diagram) Raise(Find(diagram, "picnetdgm"), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 380, 90, 0)))
+            c.Diagram(Sub(diagram) Raise(Find(diagram, "picnetdgm"), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 380, 90, 0)))
             Assert.EndsWith("user@R1>" & vbCrLf & "user@R2>", c.Text)
             Dim before As String = c.Text
-            WithDiagram(c, Sub(diagram) CType(Find(diagram, "butclose"), Button).PerformClick())
+            c.Diagram(Sub(diagram) CType(Find(diagram, "butclose"), Button).PerformClick())
             Assert.Equal(before, c.Text)
         End Using
     End Sub

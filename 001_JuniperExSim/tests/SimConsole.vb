@@ -24,11 +24,26 @@ Public Class SimConsole
     ''' <summary>Types the text; "~" in it is Enter, and keys such as {TAB} are written as SendKeys writes them.</summary>
     Public Sub Type(keys As String)
         ' One key at a time, as a user types: the simulator queues keys of its own after some keys.
-        ' Under Mono, SendKeys types "?" and a double quote without Shift.
-        For Each key As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(keys.Replace("?", "+/").Replace("""", "+'"), "[+^%]?({[^}]+}|.)")
+        ' Under Mono, SendKeys types "?" without Shift.
+        For Each key As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(keys.Replace("?", "+/"), "[+^%]?({[^}]+}|.)")
             SendKeys.SendWait(key.Value)
             Pump()
         Next
+    End Sub
+
+    ''' <summary>Opens the network diagram as the host does and lets a user act on it once it is shown.</summary>
+    Public Sub Diagram(user As Action(Of Form))
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim shown As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Name = "frmnetdgm" And f.Visible)
+                                   If shown Is Nothing Then Exit Sub
+                                   timer.Stop()
+                                   user(shown)
+                               End Sub
+        timer.Start()
+        Sim.load_exhibit()
+        timer.Dispose()
+        Process.Start("xdotool", "windowfocus --sync " & Host.Handle.ToInt64()).WaitForExit()
     End Sub
 
     Public ReadOnly Property Text As String
