@@ -9,24 +9,15 @@ Public Class ConfigurationTests
     ' The session of the example after Lab > Load lab > lab1.jcf; another device is chosen as in
     ' Network diagram > select and exit. Then "configure".
     Private Shared Function Open(Optional device As String = "R1") As SimConsole
-        Dim c As New SimConsole
-        c.Sim.load_configfile("lab1.jcf")
+        Dim c = SimConsole.OnLab()
         If device <> "R1" Then
             c.Diagram(Sub(diagram)
                           diagram.Controls.Find("CboDevicelist", True)(0).Text = device
                           CType(diagram.Controls.Find("butselexit", True)(0), Button).PerformClick()
                       End Sub)
         End If
-        c.Type("~")
         c.Type("configure~")
         Return c
-    End Function
-
-    ' Types a line and Enter; returns the console from that line on.
-    Private Shared Function Enter(c As SimConsole, line As String) As String
-        Dim start As Integer = c.Text.Length
-        c.Type(line & "~")
-        Return c.Text.Substring(start)
     End Function
 
     ' Under Mono SendKeys types no '"' and no '[': such text goes through the X server as keys.
@@ -34,10 +25,7 @@ Public Class ConfigurationTests
         Dim start As Integer = c.Text.Length
         c.Type(line)
         Process.Start("xdotool", "type '" & xtext & "'").WaitForExit()
-        For i As Integer = 1 To 20
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        Next
+        c.Pump()
         c.Type("~")
         Return c.Text.Substring(start)
     End Function
@@ -49,22 +37,22 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub SetSystemHostNameRenamesTheDevice()
         Using c = Open()
-            Assert.EndsWith("user@RX#", Enter(c, "set system host-name RX"))
-            Enter(c, "commit")
-            Assert.EndsWith("user@RX>", Enter(c, "exit"))
-            Assert.Contains("hostname = RX", Enter(c, "show configuration"))
+            Assert.EndsWith("user@RX#", c.Run("set system host-name RX"))
+            c.Run("commit")
+            Assert.EndsWith("user@RX>", c.Run("exit"))
+            Assert.Contains("hostname = RX", c.Run("show configuration"))
         End Using
     End Sub
 
     <Fact>
     Public Sub SetInterfacesOnARouter()
         Using c = Open()
-            Enter(c, "set interfaces ge-0/0/1 unit 0 family inet address 10.0.13.1/24")
-            Enter(c, "set interfaces ge-0/0/1 speed 10m")
-            Assert.Contains("hold-time = up 10, down 20", Enter(c, "set interfaces ge-0/0/1 hold-time up 10 down 20") & Enter(c, "show"))
-            Enter(c, "commit")
-            Assert.Contains("ge-0/0/1     up      up     inet    10.0.13.1", Enter(c, "run show interfaces terse"))
-            Dim conf As String = Enter(c, "run show configuration")
+            c.Run("set interfaces ge-0/0/1 unit 0 family inet address 10.0.13.1/24")
+            c.Run("set interfaces ge-0/0/1 speed 10m")
+            Assert.Contains("hold-time = up 10, down 20", c.Run("set interfaces ge-0/0/1 hold-time up 10 down 20") & c.Run("show"))
+            c.Run("commit")
+            Assert.Contains("ge-0/0/1     up      up     inet    10.0.13.1", c.Run("run show interfaces terse"))
+            Dim conf As String = c.Run("run show configuration")
             Assert.Contains("speed = 10m", conf)
             Assert.Contains("hold-time = up 10, down 20", conf)
             Assert.Contains("address = 10.0.13.1/24", conf)
@@ -74,13 +62,13 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub SetInterfacesOnASwitch()
         Using c = Open("SW1")
-            Enter(c, "set vlans v20 vlan-id 20")
-            Enter(c, "set interfaces ge-0/0/1 unit 0 family ethernet-switching port-mode trunk")
-            Enter(c, "set interfaces ge-0/0/1 unit 0 family ethernet-switching vlan members v20")
-            Enter(c, "set interfaces vlan unit 20 family inet address 10.0.20.1/24")
-            Enter(c, "commit")
-            Assert.Contains("ge-0/0/1.0        up     v20", Enter(c, "run show ethernet-switching interfaces"))
-            Dim conf As String = Enter(c, "run show configuration")
+            c.Run("set vlans v20 vlan-id 20")
+            c.Run("set interfaces ge-0/0/1 unit 0 family ethernet-switching port-mode trunk")
+            c.Run("set interfaces ge-0/0/1 unit 0 family ethernet-switching vlan members v20")
+            c.Run("set interfaces vlan unit 20 family inet address 10.0.20.1/24")
+            c.Run("commit")
+            Assert.Contains("ge-0/0/1.0        up     v20", c.Run("run show ethernet-switching interfaces"))
+            Dim conf As String = c.Run("run show configuration")
             Assert.Contains("port-mode = trunk", conf)
             Assert.Contains("members = v20", conf)
             Assert.Matches("unit 20\{\s+family inet\{\s+address = 10\.0\.20\.1", conf)
@@ -90,17 +78,17 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub SetVlans()
         Using c = Open("SW1")
-            Assert.Contains("vlan-id = 20", Enter(c, "set vlans v20 vlan-id 20") & Enter(c, "show"))
-            Enter(c, "set vlans v20 description sales")
-            Enter(c, "set vlans v20 mac-table-aging-time 300")
-            Enter(c, "set vlans v20 primary-vlan v10")
-            Enter(c, "set vlans v30 vlan-range 100-200")
-            Enter(c, "set interfaces vlan unit 20 family inet address 10.0.20.1/24")
+            Assert.Contains("vlan-id = 20", c.Run("set vlans v20 vlan-id 20") & c.Run("show"))
+            c.Run("set vlans v20 description sales")
+            c.Run("set vlans v20 mac-table-aging-time 300")
+            c.Run("set vlans v20 primary-vlan v10")
+            c.Run("set vlans v30 vlan-range 100-200")
+            c.Run("set interfaces vlan unit 20 family inet address 10.0.20.1/24")
             ' v40 is new: its row is inserted with the l3-interface value.
-            Enter(c, "set vlans v40 l3-interface vlan.20")
-            Enter(c, "commit")
-            Assert.Matches("v20 +20 ", Enter(c, "run show vlans"))
-            Dim conf As String = Enter(c, "run show configuration")
+            c.Run("set vlans v40 l3-interface vlan.20")
+            c.Run("commit")
+            Assert.Matches("v20 +20 ", c.Run("run show vlans"))
+            Dim conf As String = c.Run("run show configuration")
             Assert.Contains("description = sales", conf)
             Assert.Contains("mac-table-aging-time = 300", conf)
             Assert.Contains("primary-vlan = v10", conf)
@@ -112,15 +100,15 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub SetPoe()
         Using c = Open("SW1")
-            Assert.Contains("maximum-power = 10", Enter(c, "set poe interface all maximum-power 10") & Enter(c, "show"))
-            Enter(c, "set poe interface all priority high")
-            Enter(c, "set poe interface ge-0/0/2 maximum-power 12")
-            Enter(c, "set poe interface ge-0/0/2 disable")
-            Enter(c, "set poe guard-band 5")
-            Enter(c, "set poe management static")
-            Enter(c, "commit")
-            Assert.Matches("ge-0/0/2 +Disabled +ON +12w +high", Enter(c, "run show poe interface"))
-            Dim conf As String = Enter(c, "run show configuration")
+            Assert.Contains("maximum-power = 10", c.Run("set poe interface all maximum-power 10") & c.Run("show"))
+            c.Run("set poe interface all priority high")
+            c.Run("set poe interface ge-0/0/2 maximum-power 12")
+            c.Run("set poe interface ge-0/0/2 disable")
+            c.Run("set poe guard-band 5")
+            c.Run("set poe management static")
+            c.Run("commit")
+            Assert.Matches("ge-0/0/2 +Disabled +ON +12w +high", c.Run("run show poe interface"))
+            Dim conf As String = c.Run("run show configuration")
             Assert.Contains("guard-band = 5", conf)
             Assert.Contains("management = static", conf)
         End Using
@@ -129,14 +117,14 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub SetProtocolsStp()
         Using c = Open("SW1")
-            Assert.Contains("bridge-priority = 4096", Enter(c, "set protocols stp bridge-priority 4096") & Enter(c, "show"))
-            Assert.Contains("hello-time = 3", Enter(c, "set protocols stp hello-time 3") & Enter(c, "show"))
-            Enter(c, "set protocols stp interface all mode shared")
-            Enter(c, "set protocols stp interface ge-0/0/1 edge")
-            Enter(c, "set protocols stp interface ge-0/0/1 priority 32")
-            Enter(c, "commit")
-            Assert.Matches("ge-0/0/1\.0 +32 +32 ", Enter(c, "run show spanning-tree interface"))
-            Dim conf As String = Enter(c, "run show configuration")
+            Assert.Contains("bridge-priority = 4096", c.Run("set protocols stp bridge-priority 4096") & c.Run("show"))
+            Assert.Contains("hello-time = 3", c.Run("set protocols stp hello-time 3") & c.Run("show"))
+            c.Run("set protocols stp interface all mode shared")
+            c.Run("set protocols stp interface ge-0/0/1 edge")
+            c.Run("set protocols stp interface ge-0/0/1 priority 32")
+            c.Run("commit")
+            Assert.Matches("ge-0/0/1\.0 +32 +32 ", c.Run("run show spanning-tree interface"))
+            Dim conf As String = c.Run("run show configuration")
             Assert.Matches("interface ge-0/0/0\{\s+edge = unassigned\s+mode = shared", conf)
             Assert.Matches("interface ge-0/0/1\{\s+edge = edge\s+mode = unassigned\s+no-root-port = unassigned\s+priority = 32", conf)
         End Using
@@ -145,13 +133,13 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub SetProtocolsVstp()
         Using c = Open("SW1")
-            Enter(c, "set vlans v20 vlan-id 20")
-            Enter(c, "set protocols vstp vlan v20 bridge-priority 8192")
-            Enter(c, "set protocols vstp vlan 20 hello-time 4")
-            Enter(c, "set protocols vstp vlan all max-age 22")
-            Enter(c, "set protocols vstp vlan v20 interface ge-0/0/1 cost 100")
-            Enter(c, "commit")
-            Dim conf As String = Enter(c, "run show configuration")
+            c.Run("set vlans v20 vlan-id 20")
+            c.Run("set protocols vstp vlan v20 bridge-priority 8192")
+            c.Run("set protocols vstp vlan 20 hello-time 4")
+            c.Run("set protocols vstp vlan all max-age 22")
+            c.Run("set protocols vstp vlan v20 interface ge-0/0/1 cost 100")
+            c.Run("commit")
+            Dim conf As String = c.Run("run show configuration")
             Assert.Matches("vlan v20\{\s+bridge-priority = 8192\s+forward-delay = 15\s+hello-time = 4\s+max-age = 22", conf)
             Assert.Matches("interface ge-0/0/1\{\s+bpdu-timeout-action\{[^}]+\}\s+cost =100", conf)
         End Using
@@ -160,15 +148,15 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub SetProtocolsOspf()
         Using c = Open()
-            Assert.Contains("interface ge-0/0/0", Enter(c, "set protocols ospf area 0 interface ge-0/0/0") & Enter(c, "show"))
-            Enter(c, "set protocols ospf area 1 stub")
-            Assert.Contains("Stub areas cannot act as transit areas", Enter(c, "set protocols ospf area 1 virtual-link neighbor-id 3.3.3.3 transit-area 1"))
-            Enter(c, "set protocols ospf area 2 stub no-summaries")
-            Assert.Contains("Stub areas cannot act as transit areas", Enter(c, "set protocols ospf area 2 virtual-link neighbor-id 3.3.3.3 transit-area 2"))
-            Enter(c, "set protocols ospf area 3 interface ge-0/0/1")
-            Assert.Matches("^[^\r\n]+\r\n\[edit\]\r\nuser@R1#$", Enter(c, "set protocols ospf area 3 virtual-link neighbor-id 3.3.3.3 transit-area 3"))
-            Enter(c, "commit")
-            Assert.Matches("ge-0/0/0 +PtToPt +0\.0\.0\.0 ", Enter(c, "run show ospf interface"))
+            Assert.Contains("interface ge-0/0/0", c.Run("set protocols ospf area 0 interface ge-0/0/0") & c.Run("show"))
+            c.Run("set protocols ospf area 1 stub")
+            Assert.Contains("Stub areas cannot act as transit areas", c.Run("set protocols ospf area 1 virtual-link neighbor-id 3.3.3.3 transit-area 1"))
+            c.Run("set protocols ospf area 2 stub no-summaries")
+            Assert.Contains("Stub areas cannot act as transit areas", c.Run("set protocols ospf area 2 virtual-link neighbor-id 3.3.3.3 transit-area 2"))
+            c.Run("set protocols ospf area 3 interface ge-0/0/1")
+            Assert.Matches("^[^\r\n]+\r\n\[edit\]\r\nuser@R1#$", c.Run("set protocols ospf area 3 virtual-link neighbor-id 3.3.3.3 transit-area 3"))
+            c.Run("commit")
+            Assert.Matches("ge-0/0/0 +PtToPt +0\.0\.0\.0 ", c.Run("run show ospf interface"))
         End Using
     End Sub
 
@@ -176,63 +164,63 @@ Public Class ConfigurationTests
     Public Sub SetProtocolsRip()
         Using c = Open()
             XEnter(c, "set protocols rip group G1 export ", "[p1 p2]")
-            Dim shown As String = Enter(c, "set protocols rip group G1 neighbor ge-0/0/0 import p3") & Enter(c, "show")
+            Dim shown As String = c.Run("set protocols rip group G1 neighbor ge-0/0/0 import p3") & c.Run("show")
             Assert.Contains("export p1", shown)
             Assert.Contains("export p2", shown)
             Assert.Contains("import p3", shown)
-            Enter(c, "commit")
-            Assert.Matches("ge-0/0/0 +Up +10\.0\.12\.1 +10\.0\.12\.2 ", Enter(c, "run show rip neighbor"))
+            c.Run("commit")
+            Assert.Matches("ge-0/0/0 +Up +10\.0\.12\.1 +10\.0\.12\.2 ", c.Run("run show rip neighbor"))
         End Using
     End Sub
 
     <Fact>
     Public Sub SetProtocolsBgp()
         Using c = Open()
-            Enter(c, "set protocols bgp group B1 type external")
-            Enter(c, "set protocols bgp group B1 peer-as 65002")
-            Enter(c, "set protocols bgp group B1 hold-time 60")
-            Enter(c, "set protocols bgp group B1 neighbor 10.0.12.2")
-            Enter(c, "set protocols bgp group B1 neighbor 10.0.12.2 peer-as 65003")
-            Enter(c, "commit")
-            Dim groups As String = Enter(c, "run show bgp group")
+            c.Run("set protocols bgp group B1 type external")
+            c.Run("set protocols bgp group B1 peer-as 65002")
+            c.Run("set protocols bgp group B1 hold-time 60")
+            c.Run("set protocols bgp group B1 neighbor 10.0.12.2")
+            c.Run("set protocols bgp group B1 neighbor 10.0.12.2 peer-as 65003")
+            c.Run("commit")
+            Dim groups As String = c.Run("run show bgp group")
             Assert.Contains("Group Type: external Local AS: 65001", groups)
             Assert.Contains("Holdtime: 60", groups)
-            Assert.Contains("Peer: 10.0.12.2 AS 65003", Enter(c, "run show bgp neighbor"))
+            Assert.Contains("Peer: 10.0.12.2 AS 65003", c.Run("run show bgp neighbor"))
         End Using
     End Sub
 
     <Fact>
     Public Sub SetProtocolsMplsAndLdp()
         Using c = Open()
-            Enter(c, "set interfaces ge-0/0/0 unit 0 family mpls")
-            Assert.Contains("interface ge-0/0/0", Enter(c, "set protocols mpls interface ge-0/0/0") & Enter(c, "show"))
-            Assert.Contains("interface all;", Enter(c, "set protocols ldp interface all") & Enter(c, "show"))
-            Enter(c, "commit")
-            Assert.Matches("ge-0/0/0 +up +<none>", Enter(c, "run show mpls interface"))
-            Assert.Contains("family mpls;", Enter(c, "run show configuration"))
+            c.Run("set interfaces ge-0/0/0 unit 0 family mpls")
+            Assert.Contains("interface ge-0/0/0", c.Run("set protocols mpls interface ge-0/0/0") & c.Run("show"))
+            Assert.Contains("interface all;", c.Run("set protocols ldp interface all") & c.Run("show"))
+            c.Run("commit")
+            Assert.Matches("ge-0/0/0 +up +<none>", c.Run("run show mpls interface"))
+            Assert.Contains("family mpls;", c.Run("run show configuration"))
         End Using
     End Sub
 
     <Fact>
     Public Sub SetRoutingOptions()
         Using c = Open()
-            Enter(c, "set routing-options static route 10.0.50.0/24 next-hop 10.0.12.2")
+            c.Run("set routing-options static route 10.0.50.0/24 next-hop 10.0.12.2")
             ' The router id must be the device's highest address as the code orders them.
-            Assert.Contains("router-id1.1.1.1", Enter(c, "set routing-options router-id 1.1.1.1") & Enter(c, "show"))
-            Enter(c, "set routing-options autonomous-system 65010")
-            Enter(c, "commit")
-            Assert.Matches("10\.0\.50\.0 +255\.255\.255\.0 +10\.0\.12\.2 +static", Enter(c, "run show routing-options static route"))
-            Assert.Contains("autonomous-system 65010", Enter(c, "run show configuration"))
+            Assert.Contains("router-id1.1.1.1", c.Run("set routing-options router-id 1.1.1.1") & c.Run("show"))
+            c.Run("set routing-options autonomous-system 65010")
+            c.Run("commit")
+            Assert.Matches("10\.0\.50\.0 +255\.255\.255\.0 +10\.0\.12\.2 +static", c.Run("run show routing-options static route"))
+            Assert.Contains("autonomous-system 65010", c.Run("run show configuration"))
         End Using
     End Sub
 
     <Fact>
     Public Sub SetPolicyOptions()
         Using c = Open()
-            Enter(c, "set policy-options policy-statement P1 term T1 from protocol rip")
-            Enter(c, "set policy-options policy-statement P1 term T1 from prefix-list PL1")
-            Enter(c, "set policy-options policy-statement P1 term T1 to protocol ospf")
-            Dim shown As String = Enter(c, "set policy-options policy-statement P1 term T1 then accept") & Enter(c, "show")
+            c.Run("set policy-options policy-statement P1 term T1 from protocol rip")
+            c.Run("set policy-options policy-statement P1 term T1 from prefix-list PL1")
+            c.Run("set policy-options policy-statement P1 term T1 to protocol ospf")
+            Dim shown As String = c.Run("set policy-options policy-statement P1 term T1 then accept") & c.Run("show")
             Assert.Matches("Policy-statement P1\{\s+term T1\{\s+from\{\s+protocol rip\s+\}\s+then\{\s+accept", shown)
             Assert.DoesNotContain("error", shown)
         End Using
@@ -241,37 +229,37 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub EditUpTopExitAndQuitMoveTheBanner()
         Using c = Open()
-            Assert.EndsWith("[edit interfaces ge-0/0/1]" & vbCrLf & "user@R1#", Enter(c, "edit interfaces ge-0/0/1"))
-            Assert.EndsWith("[edit interfaces ge-0/0/1 unit 0]" & vbCrLf & "user@R1#", Enter(c, "edit unit 0"))
-            Assert.EndsWith("[edit interfaces ge-0/0/1]" & vbCrLf & "user@R1#", Enter(c, "up"))
+            Assert.EndsWith("[edit interfaces ge-0/0/1]" & vbCrLf & "user@R1#", c.Run("edit interfaces ge-0/0/1"))
+            Assert.EndsWith("[edit interfaces ge-0/0/1 unit 0]" & vbCrLf & "user@R1#", c.Run("edit unit 0"))
+            Assert.EndsWith("[edit interfaces ge-0/0/1]" & vbCrLf & "user@R1#", c.Run("up"))
             ' A set after up keeps the banner.
-            Assert.EndsWith("[edit interfaces ge-0/0/1]" & vbCrLf & "user@R1#", Enter(c, "set speed 10m"))
-            Assert.EndsWith("[edit]" & vbCrLf & "user@R1#", Enter(c, "top"))
-            Assert.EndsWith("[edit protocols ospf]" & vbCrLf & "user@R1#", Enter(c, "top edit protocols ospf"))
-            Assert.EndsWith("[edit]" & vbCrLf & "user@R1#", Enter(c, "exit"))
-            Enter(c, "edit system")
-            Assert.EndsWith("[edit]" & vbCrLf & "user@R1#", Enter(c, "quit"))
-            Assert.EndsWith("user@R1>", Enter(c, "quit"))
+            Assert.EndsWith("[edit interfaces ge-0/0/1]" & vbCrLf & "user@R1#", c.Run("set speed 10m"))
+            Assert.EndsWith("[edit]" & vbCrLf & "user@R1#", c.Run("top"))
+            Assert.EndsWith("[edit protocols ospf]" & vbCrLf & "user@R1#", c.Run("top edit protocols ospf"))
+            Assert.EndsWith("[edit]" & vbCrLf & "user@R1#", c.Run("exit"))
+            c.Run("edit system")
+            Assert.EndsWith("[edit]" & vbCrLf & "user@R1#", c.Run("quit"))
+            Assert.EndsWith("user@R1>", c.Run("quit"))
         End Using
     End Sub
 
     <Fact>
     Public Sub ShowAtTheTopAndInsideAnEditLevel()
         Using c = Open()
-            Assert.Matches("system \{\r\n +domain-name = lab\.local;\r\n\}", Enter(c, "set system domain-name lab.local") & Enter(c, "show"))
-            Enter(c, "edit interfaces ge-0/0/1")
-            Assert.Contains("speed = 10m;" & vbCrLf & "[edit interfaces ge-0/0/1]", Enter(c, "set speed 10m") & Enter(c, "show"))
+            Assert.Matches("system \{\r\n +domain-name = lab\.local;\r\n\}", c.Run("set system domain-name lab.local") & c.Run("show"))
+            c.Run("edit interfaces ge-0/0/1")
+            Assert.Contains("speed = 10m;" & vbCrLf & "[edit interfaces ge-0/0/1]", c.Run("set speed 10m") & c.Run("show"))
         End Using
     End Sub
 
     <Fact>
     Public Sub DeleteResetsTheLevelToTheDefaults()
         Using c = Open()
-            Enter(c, "set system domain-name lab.local")
-            Enter(c, "edit interfaces ge-0/0/1")
-            Enter(c, "set speed 10m")
-            Assert.Contains("Delete everything under this level? [yes/no]", Enter(c, "delete"))
-            Enter(c, "yes")
+            c.Run("set system domain-name lab.local")
+            c.Run("edit interfaces ge-0/0/1")
+            c.Run("set speed 10m")
+            Assert.Contains("Delete everything under this level? [yes/no]", c.Run("delete"))
+            c.Run("yes")
             Dim conf As String = WorkingFile()
             Assert.Matches("Begin ge-0/0/1\r\n +speed = unassigned", conf)
             Assert.Contains("domain-name = lab.local", conf)
@@ -281,10 +269,10 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub RenameReplacesTheValueAtTheTopAndInsideALevel()
         Using c = Open()
-            Enter(c, "set system domain-name lab.local")
-            Assert.Contains("domain-name = new.org;", Enter(c, "rename system domain-name lab.local to domain-name new.org") & Enter(c, "show"))
-            Enter(c, "edit system")
-            Enter(c, "rename domain-name new.org to domain-name b.org")
+            c.Run("set system domain-name lab.local")
+            Assert.Contains("domain-name = new.org;", c.Run("rename system domain-name lab.local to domain-name new.org") & c.Run("show"))
+            c.Run("edit system")
+            c.Run("rename domain-name new.org to domain-name b.org")
             Assert.Contains("          domain-name = b.org" & vbCrLf, WorkingFile())
         End Using
     End Sub
@@ -293,7 +281,7 @@ Public Class ConfigurationTests
     Public Sub AnnotateWritesTheCommentAboveTheBlock()
         Using c = Open()
             XEnter(c, "annotate system ", """top""")
-            Enter(c, "edit system")
+            c.Run("edit system")
             XEnter(c, "annotate root-authentication ", """inner""")
             Dim conf As String = WorkingFile()
             Assert.Contains("Begin R1" & vbCrLf & "     ""top""" & vbCrLf & "     Begin system", conf)
@@ -305,31 +293,31 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub RunGivesTheOperationalAnswerAndStaysInConfigurationMode()
         Using c = Open()
-            Assert.Matches("ge-0/0/0 +up +up +inet +10\.0\.12\.1 .*\r\n(.*\r\n)*\[edit\]\r\nuser@R1#$", Enter(c, "run show interfaces terse"))
+            Assert.Matches("ge-0/0/0 +up +up +inet +10\.0\.12\.1 .*\r\n(.*\r\n)*\[edit\]\r\nuser@R1#$", c.Run("run show interfaces terse"))
         End Using
     End Sub
 
     <Fact>
     Public Sub CommitMakesTheCandidateActive()
         Using c = Open()
-            Enter(c, "set interfaces ge-0/0/1 unit 0 family inet address 10.0.14.1/24")
-            Assert.DoesNotContain("10.0.14.1", Enter(c, "run show interfaces terse"))
-            Assert.Contains("commit complete", Enter(c, "commit"))
-            Assert.Contains("10.0.14.1", Enter(c, "run show interfaces terse"))
+            c.Run("set interfaces ge-0/0/1 unit 0 family inet address 10.0.14.1/24")
+            Assert.DoesNotContain("10.0.14.1", c.Run("run show interfaces terse"))
+            Assert.Contains("commit complete", c.Run("commit"))
+            Assert.Contains("10.0.14.1", c.Run("run show interfaces terse"))
         End Using
     End Sub
 
     <Fact>
     Public Sub RollbackReturnsToTheConfigurationBeforeTheLastCommit()
         Using c = Open()
-            Assert.Contains("The configuration has not been yet comitted to rollback", Enter(c, "rollback"))
-            Enter(c, "set system domain-name first.org")
-            Enter(c, "commit")
-            Enter(c, "set system domain-name second.org")
-            Enter(c, "commit")
-            Assert.Contains("rollback complete", Enter(c, "rollback"))
-            Enter(c, "commit")
-            Assert.Contains("domain-name = first.org", Enter(c, "run show configuration"))
+            Assert.Contains("The configuration has not been yet comitted to rollback", c.Run("rollback"))
+            c.Run("set system domain-name first.org")
+            c.Run("commit")
+            c.Run("set system domain-name second.org")
+            c.Run("commit")
+            Assert.Contains("rollback complete", c.Run("rollback"))
+            c.Run("commit")
+            Assert.Contains("domain-name = first.org", c.Run("run show configuration"))
         End Using
     End Sub
 
@@ -338,14 +326,14 @@ Public Class ConfigurationTests
         Dim saved As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "cmsave")
         Try
             Using c = Open()
-                Enter(c, "set system domain-name saved.org")
-                Enter(c, "save cmsave")
+                c.Run("set system domain-name saved.org")
+                c.Run("save cmsave")
                 Assert.Contains("domain-name = saved.org", File.ReadAllText(saved & ".jcf"))
                 Assert.Contains("<interface_details_pmt>", File.ReadAllText(saved & ".tbl"))
-                Enter(c, "set system domain-name later.org")
-                Assert.Contains("load complete", Enter(c, "load override cmsave"))
-                Enter(c, "commit")
-                Assert.Contains("domain-name = saved.org", Enter(c, "run show configuration"))
+                c.Run("set system domain-name later.org")
+                Assert.Contains("load complete", c.Run("load override cmsave"))
+                c.Run("commit")
+                Assert.Contains("domain-name = saved.org", c.Run("run show configuration"))
             End Using
         Finally
             File.Delete(saved & ".jcf")
@@ -356,8 +344,8 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub ExitWithUncommittedChangesWarns()
         Using c = Open()
-            Enter(c, "set system domain-name lab.local")
-            Assert.EndsWith("The configuration has been changed but not committed" & vbCrLf & "Exiting Configuration Mode" & vbCrLf & "user@R1>", Enter(c, "exit"))
+            c.Run("set system domain-name lab.local")
+            Assert.EndsWith("The configuration has been changed but not committed" & vbCrLf & "Exiting Configuration Mode" & vbCrLf & "user@R1>", c.Run("exit"))
         End Using
     End Sub
 
@@ -365,10 +353,10 @@ Public Class ConfigurationTests
     Public Sub ARefusedValueChangesNothing()
         Using c = Open()
             Dim before As String = WorkingFile()
-            Assert.Contains("syntax error, expecting <identifier>.", Enter(c, "set interfaces ge-0/0/1 unit 0 family inet address 10.0.300.1/24"))
+            Assert.Contains("syntax error, expecting <identifier>.", c.Run("set interfaces ge-0/0/1 unit 0 family inet address 10.0.300.1/24"))
             Assert.Equal(before, WorkingFile())
-            Enter(c, "commit")
-            Assert.Matches("ge-0/0/1 +up +up +inet +10\.0\.13\.1 ", Enter(c, "run show interfaces terse"))
+            c.Run("commit")
+            Assert.Matches("ge-0/0/1 +up +up +inet +10\.0\.13\.1 ", c.Run("run show interfaces terse"))
         End Using
     End Sub
 End Class

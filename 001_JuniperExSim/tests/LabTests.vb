@@ -3,13 +3,6 @@ Imports System.IO
 ''' <summary>Labs, the network diagram and the host's calls, as the example host joins them.</summary>
 Public Class LabTests
 
-    Private Shared Function LabLoaded() As SimConsole
-        Dim c As New SimConsole
-        c.Sim.load_configfile("lab1.jcf")
-        c.Type("~")
-        Return c
-    End Function
-
     Private Shared Function Find(form As Form, name As String) As Control
         Return form.Controls.Find(name, True)(0)
     End Function
@@ -21,7 +14,7 @@ Public Class LabTests
 
     <Fact>
     Public Sub LoadingALabBringsItsDevicesAndTables()
-        Using c = LabLoaded()
+        Using c = SimConsole.OnLab()
             Assert.EndsWith("user@R1>", c.Text)
             c.Type("show interfaces terse~")
             Assert.Matches("ge-0/0/0 .* 10\.0\.12\.1 ", c.Text)
@@ -30,7 +23,7 @@ Public Class LabTests
 
     <Fact>
     Public Sub DiagramShowsTheLabAndSelectAndExitSwitchesTheDevice()
-        Using c = LabLoaded()
+        Using c = SimConsole.OnLab()
             Dim picture As Image = Nothing, description As String = "", devices As String = "", details As String = ""
             c.Diagram(Sub(diagram)
                                picture = CType(Find(diagram, "picnetdgm"), PictureBox).Image
@@ -52,7 +45,7 @@ Public Class LabTests
 
     <Fact>
     Public Sub ClickOnADevicePanelSelectsItAndCloseChangesNothing()
-        Using c = LabLoaded()
+        Using c = SimConsole.OnLab()
             c.Diagram(Sub(diagram) Raise(Find(diagram, "picnetdgm"), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 380, 90, 0)))
             Assert.EndsWith("user@R1>" & vbCrLf & "user@R2>", c.Text)
             Dim before As String = c.Text
@@ -63,7 +56,7 @@ Public Class LabTests
 
     <Fact>
     Public Sub ExportedFileWrittenBySaveLoadsBack()
-        Using c = LabLoaded()
+        Using c = SimConsole.OnLab()
             c.Type("configure~set system host-name RX~commit~save exp1~")
             For Each ext As String In {".jcf", ".tbl"}
                 File.Copy("exp1" & ext, Path.Combine("userconf_files", "exp1" & ext), True)
@@ -78,7 +71,7 @@ Public Class LabTests
 
     <Fact>
     Public Sub HostCallsShowTheAnswerAndReplaceAndReadTheConsole()
-        Using c = LabLoaded()
+        Using c = SimConsole.OnLab()
             c.Type("show version~")
             Assert.Equal(vbCrLf & "user@R1>show version", c.Sim.copytofile1())
             c.Sim.Dispshans("Answer")

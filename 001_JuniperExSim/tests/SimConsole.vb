@@ -31,6 +31,21 @@ Public Class SimConsole
         Next
     End Sub
 
+    ''' <summary>The example's session after Lab > Load lab > lab1.jcf and Enter: the prompt of R1.</summary>
+    Public Shared Function OnLab() As SimConsole
+        Dim c As New SimConsole
+        c.Sim.load_configfile("lab1.jcf")
+        c.Type("~")
+        Return c
+    End Function
+
+    ''' <summary>Types one command line and Enter; returns what the console added.</summary>
+    Public Function Run(line As String) As String
+        Dim before As Integer = Text.Length
+        Type(line & "~")
+        Return Text.Substring(before)
+    End Function
+
     ''' <summary>Opens the network diagram as the host does and lets a user act on it once it is shown.</summary>
     Public Sub Diagram(user As Action(Of Form))
         Dim timer As New Timer With {.Interval = 50}
@@ -53,7 +68,7 @@ Public Class SimConsole
     End Property
 
     ' Lets the console handle the keys that the simulator queues itself (it sends {BACKSPACE} and {END}).
-    Private Sub Pump()
+    Public Sub Pump()
         For i As Integer = 1 To 10
             Application.DoEvents()
             Threading.Thread.Sleep(2)
