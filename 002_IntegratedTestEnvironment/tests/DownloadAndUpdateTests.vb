@@ -9,10 +9,6 @@ Imports Mono.Data.Sqlite
 <Collection("Launcher")>
 Public Class DownloadAndUpdateTests
 
-    Private Shared Function Started(program As String, arguments As String) As String
-        Return "started as " & Path.Combine(SampleLayout.Folder, program) & " with arguments [" & arguments & "]"
-    End Function
-
     <Fact>
     Public Sub J5_CheckUpdatesComparesTheServersVersionWithTheInstallers_NoUpdatesWhenTheServerIsAway()
         Using app As New Launcher()
@@ -41,9 +37,9 @@ Public Class DownloadAndUpdateTests
             app.Answer("OK")
             app.ClickLink(app.Find("lblLink"))
             Launcher.WaitUntil(Function() File.Exists(SampleLayout.StandInLog) AndAlso File.ReadAllLines(SampleLayout.StandInLog).Length = 3)
-            Assert.Equal({Started("explorer.exe", Path.Combine(SampleLayout.Folder, "JN0-102(JNCIA)/JNCIA.url")),
-                          Started("explorer.exe", "http://127.0.0.1:8765/home/200-301.html"),
-                          Started("explorer.exe", "http://www.quaderen.com")}, SampleLayout.StartedPrograms())
+            Assert.Equal({SampleLayout.Started("explorer.exe", Path.Combine(SampleLayout.Folder, "JN0-102(JNCIA)/JNCIA.url")),
+                          SampleLayout.Started("explorer.exe", "http://127.0.0.1:8765/home/200-301.html"),
+                          SampleLayout.Started("explorer.exe", "http://www.quaderen.com")}, SampleLayout.StartedPrograms())
         End Using
     End Sub
 
@@ -54,7 +50,7 @@ Public Class DownloadAndUpdateTests
             app.ClickInRow(app.Form.dynamicTableTab2, "200-301", "In")
             Assert.Equal("Closing Application: Application will restart after installation", app.Answer("OK"))
             Assert.True(app.Ended())
-            Assert.Equal({Started("download/200-301.exe", "")}, SampleLayout.StartedPrograms())
+            Assert.Equal({SampleLayout.Started("download/200-301.exe", "")}, SampleLayout.StartedPrograms())
         End Using
     End Sub
 
@@ -92,8 +88,7 @@ Public Class DownloadAndUpdateTests
     End Sub
 
     Private Shared Sub SetLink(examNo As String, link As String)
-        Using conn As New SqliteConnection("Data Source=" & Path.Combine(SampleLayout.Setup, "ExamDetails.mdb"))
-            conn.Open()
+        Using conn As SqliteConnection = SampleLayout.Database()
             Using cmd As New SqliteCommand("update AvailExams set Link = @link where ExamNo = @no", conn)
                 cmd.Parameters.AddWithValue("@link", link)
                 cmd.Parameters.AddWithValue("@no", examNo)
@@ -113,7 +108,7 @@ Public Class DownloadAndUpdateTests
                 End Using
             Next
             Assert.True(launcher.WaitForExit(20000))
-            Assert.Equal({Started("download/ITESetup.exe", "")}, SampleLayout.StartedPrograms())
+            Assert.Equal({SampleLayout.Started("download/ITESetup.exe", "")}, SampleLayout.StartedPrograms())
         End Using
     End Sub
 

@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Threading
 Imports IntegratedTestEnvironment
+Imports Mono.Data.Sqlite
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -46,6 +47,18 @@ Public Class SampleLayout
             client.DownloadString(url)
         End Using
         Return True
+    End Function
+
+    ' The line the stand-in program writes when it is started as program (a path under the exe's folder).
+    Public Shared Function Started(program As String, arguments As String) As String
+        Return "started as " & Path.Combine(Folder, program) & " with arguments [" & arguments & "]"
+    End Function
+
+    ' The launcher's database, opened directly to read or prepare what a test needs.
+    Public Shared Function Database() As SqliteConnection
+        Dim conn As New SqliteConnection("Data Source=" & Path.Combine(Setup, "ExamDetails.mdb"))
+        conn.Open()
+        Return conn
     End Function
 
     ' The lines the stand-in program wrote since the last call.

@@ -39,7 +39,7 @@ Public Class LauncherTests
             app.ClickInRow(app.Form.dynamicTable, "SY0-301", "In")
             Launcher.WaitUntil(Function() File.Exists(SampleLayout.StandInLog))
             Launcher.WaitUntil(Function() app.OnUi(Function() app.Form.Visible))
-            Assert.Equal({"started as " & Path.Combine(SampleLayout.Folder, "SY0-301(Security+)/Registration.exe") & " with arguments []"}, SampleLayout.StartedPrograms())
+            Assert.Equal({SampleLayout.Started("SY0-301(Security+)/Registration.exe", "")}, SampleLayout.StartedPrograms())
         End Using
     End Sub
 
@@ -49,14 +49,13 @@ Public Class LauncherTests
             app.ClickInRow(app.Form.dynamicTable, "SY0-301", "Un")
             Assert.Equal("Uninstall Exam: Do you want to uninstall this exam from your computer?", app.Answer("Yes"))
             Launcher.WaitUntil(Function() app.OnUi(Function() app.Form.Visible) And Installed("SY0-301") = "NO")
-            Assert.Equal({"started as " & Path.Combine(SampleLayout.Folder, "SY0-301(Security+)/uninst.exe") & " with arguments []"}, SampleLayout.StartedPrograms())
+            Assert.Equal({SampleLayout.Started("SY0-301(Security+)/uninst.exe", "")}, SampleLayout.StartedPrograms())
             Assert.Equal("Yes", Installed("JN0-102"))
         End Using
     End Sub
 
     Private Shared Function Installed(examNo As String) As String
-        Using conn As New SqliteConnection("Data Source=" & Path.Combine(SampleLayout.Setup, "ExamDetails.mdb"))
-            conn.Open()
+        Using conn As SqliteConnection = SampleLayout.Database()
             Using cmd As New SqliteCommand("select Installed from AvailExams where ExamNo = @no", conn)
                 cmd.Parameters.AddWithValue("@no", examNo)
                 Return CStr(cmd.ExecuteScalar())
