@@ -7,13 +7,16 @@ Partial Public Class JunosExSim
     ''' read-only, and removes a typed Tab or line break again with a queued {BACKSPACE}. The Mono
     ''' text box acts on Tab and Backspace before KeyPress (or not at all once the key is handled),
     ''' and types Enter as a bare line feed. So here these keys are applied after KeyPress as the
-    ''' edit control applies them, unless the text box has already done so.
+    ''' edit control applies them, unless the text box has already done so. Mono raises KeyPress for
+    ''' Tab only when it could open the X input method, which fails now and then, so the Tab's
+    ''' KeyPress is raised here instead, always before the Tab is typed.
     ''' </summary>
     Private Sub txtconsole_KeyDownAfterKeyPress(sender As Object, e As KeyEventArgs) Handles txtconsole.KeyDown
         Dim textlength As Integer = txtconsole.TextLength
         If e.KeyCode = Keys.Tab Then
-            e.Handled = True
+            e.SuppressKeyPress = True
             txtconsole.BeginInvoke(New MethodInvoker(Sub()
+                                                         txtconsole_KeyPress(txtconsole, New KeyPressEventArgs(ControlChars.Tab))
                                                          If Not txtconsole.Text.EndsWith(vbTab) Then txtconsole.SelectedText = vbTab
                                                      End Sub))
         ElseIf e.KeyCode = Keys.Back Then
