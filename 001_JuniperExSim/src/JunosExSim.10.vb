@@ -53,6 +53,11 @@ Partial Public Class JunosExSim
             cmd_smae_hier(1) = rdr.Item("nextcmd_same_hierarchy")
             Me.blnLeafStmt(1) = rdr.Item("leaf_stmt")
             cmdindex(2) = rdr.Item("cmd_index")
+            Dim row_nextlevel As Object = rdr.Item("nextlevel")
+            Dim row_leaf As Object = rdr.Item("leaf_stmt")
+            Dim row_nextcmd As Object = rdr.Item("nextcmd_same_hierarchy")
+            Dim row_index As Object = rdr.Item("cmd_index")
+            rdr.Close()
             Call ChkForHieriarchy(cmd_smae_hier(1), Me.blnLeafStmt(1), 1)
             ' Values found for an earlier level are cleared so find_rout_vbles does not mix them
             ' with this level's values.
@@ -80,16 +85,16 @@ Partial Public Class JunosExSim
             ' words, the command is not found. With no deeper level and the input ending here, the
             ' statement is complete. With a deeper level but the input ending here, the
             ' end-of-command check runs.
-            If rdr.Item("nextlevel") = True And UBound(cmd_typed_split) > 2 Then
-                cmdindex(2) = rdr.Item("cmd_index")
-                blnleafstmt = rdr.Item("leaf_stmt")
+            If row_nextlevel = True And UBound(cmd_typed_split) > 2 Then
+                cmdindex(2) = row_index
+                blnleafstmt = row_leaf
                 Call check_commandinthirdlevel(blnleafstmt)
-            ElseIf rdr.Item("nextlevel") = False And UBound(cmd_typed_split) >= 3 Then
+            ElseIf row_nextlevel = False And UBound(cmd_typed_split) >= 3 Then
                 cmd_status = "Command Not Found"
-            ElseIf rdr.Item("nextlevel") = False And UBound(cmd_typed_split) = 2 Then
+            ElseIf row_nextlevel = False And UBound(cmd_typed_split) = 2 Then
                 ' edit moves into a hierarchy, so it is refused when the matched statement is a
                 ' leaf.
-                If cmd_typed_split(0) = "edit" And rdr.Item("leaf_stmt") = True Then
+                If cmd_typed_split(0) = "edit" And row_leaf = True Then
                     cmd_status = "Synatx error,cannot move to that hiererchy"
                     Exit Sub
                 Else
@@ -127,9 +132,9 @@ Partial Public Class JunosExSim
 
 
                 End If
-            ElseIf rdr.Item("nextlevel") = True And UBound(cmd_typed_split) = 2 Then
-                blnleafstmt = rdr.Item("leaf_stmt")
-                blnnextcmd = rdr.Item("nextcmd_same_hierarchy")
+            ElseIf row_nextlevel = True And UBound(cmd_typed_split) = 2 Then
+                blnleafstmt = row_leaf
+                blnnextcmd = row_nextcmd
                 Call checkfor_endcommandin_thirdlevel(blnleafstmt, blnnextcmd)
             End If
         End If
@@ -153,6 +158,11 @@ Partial Public Class JunosExSim
         cmd_smae_hier(1) = rdr.Item("nextcmd_same_hierarchy")
         Me.blnLeafStmt(1) = rdr.Item("leaf_stmt")
         cmdindex(2) = rdr.Item("cmd_index")
+        Dim row_nextlevel As Object = rdr.Item("nextlevel")
+        Dim row_leaf As Object = rdr.Item("leaf_stmt")
+        Dim row_nextcmd As Object = rdr.Item("nextcmd_same_hierarchy")
+        Dim row_index As Object = rdr.Item("cmd_index")
+        rdr.Close()
         Call ChkForHieriarchy(cmd_smae_hier(1), Me.blnLeafStmt(1), 1)
         For incrvbles As Integer = 0 To UBound(routvbles)
             routvbles(incrvbles) = ""
@@ -167,14 +177,14 @@ Partial Public Class JunosExSim
         Else
             config_modify(routvbles, cfg_path, cmd_typed_split(2))
         End If
-        If rdr.Item("nextlevel") = True And UBound(cmd_typed_split) > 2 Then
-            cmdindex(2) = rdr.Item("cmd_index")
-            blnleafstmt = rdr.Item("leaf_stmt")
+        If row_nextlevel = True And UBound(cmd_typed_split) > 2 Then
+            cmdindex(2) = row_index
+            blnleafstmt = row_leaf
             Call check_commandinthirdlevel(blnleafstmt)
-        ElseIf rdr.Item("nextlevel") = False And UBound(cmd_typed_split) >= 3 Then
+        ElseIf row_nextlevel = False And UBound(cmd_typed_split) >= 3 Then
             cmd_status = "Command Not Found"
-        ElseIf rdr.Item("nextlevel") = False And UBound(cmd_typed_split) = 2 Then
-            If cmd_typed_split(0) = "edit" And rdr.Item("leaf_stmt") = True Then
+        ElseIf row_nextlevel = False And UBound(cmd_typed_split) = 2 Then
+            If cmd_typed_split(0) = "edit" And row_leaf = True Then
                 cmd_status = "Synatx error,cannot move to that hiererchy"
                 Exit Sub
             Else
@@ -210,9 +220,9 @@ Partial Public Class JunosExSim
                     config_modify(routvbles, cfg_path, cmd_typed_split(2))
                 End If
             End If
-        ElseIf rdr.Item("nextlevel") = True And UBound(cmd_typed_split) = 2 Then
-            blnleafstmt = rdr.Item("leaf_stmt")
-            blnnextcmd = rdr.Item("nextcmd_same_hierarchy")
+        ElseIf row_nextlevel = True And UBound(cmd_typed_split) = 2 Then
+            blnleafstmt = row_leaf
+            blnnextcmd = row_nextcmd
             Call checkfor_endcommandin_thirdlevel(blnleafstmt, blnnextcmd)
         End If
     End Sub
@@ -263,6 +273,11 @@ Partial Public Class JunosExSim
                 cmd_smae_hier(6) = rdr.Item("nextcmd_same_hierarchy")
                 blnLeafStmt(6) = rdr.Item("leaf_stmt")
                 cmdindex(7) = rdr.Item("cmd_index")
+                Dim row_nextlevel As Object = rdr.Item("nextlevel")
+                Dim row_leaf As Object = rdr.Item("leaf_stmt")
+                Dim row_nextcmd As Object = rdr.Item("nextcmd_same_hierarchy")
+                Dim row_index As Object = rdr.Item("cmd_index")
+                rdr.Close()
                 Call ChkForHieriarchy(cmd_smae_hier(6), blnLeafStmt(6), 6)
                 For incrvbles As Integer = 0 To UBound(routvbles)
                     routvbles(incrvbles) = ""
@@ -285,14 +300,14 @@ Partial Public Class JunosExSim
                     config_modify(routvbles, cfg_path, cmd_typed_split(7))
                 End If
 
-                If rdr.Item("nextlevel") = True And UBound(cmd_typed_split) > 7 Then
-                    cmdindex(7) = rdr.Item("cmd_index")
-                    leaf_stmt = rdr.Item("leaf_stmt")
+                If row_nextlevel = True And UBound(cmd_typed_split) > 7 Then
+                    cmdindex(7) = row_index
+                    leaf_stmt = row_leaf
                     Call check_commandineigthlevel(leaf_stmt)
-                ElseIf rdr.Item("nextlevel") = False And UBound(cmd_typed_split) >= 8 Then
+                ElseIf row_nextlevel = False And UBound(cmd_typed_split) >= 8 Then
                     cmd_status = "Command Not Found"
-                ElseIf rdr.Item("nextlevel") = False And UBound(cmd_typed_split) = 7 Then
-                    If cmd_typed_split(0) = "edit" And rdr.Item("leaf_stmt") = True Then
+                ElseIf row_nextlevel = False And UBound(cmd_typed_split) = 7 Then
+                    If cmd_typed_split(0) = "edit" And row_leaf = True Then
                         cmd_status = "Synatx error,cannot move to that hiererchy"
                         Exit Sub
                     Else
@@ -324,12 +339,12 @@ Partial Public Class JunosExSim
                             config_modify(routvbles, cfg_path, cmd_typed_split(7))
                         End If
                     End If
-                ElseIf rdr.Item("nextlevel") = True And UBound(cmd_typed_split) = 7 Then
+                ElseIf row_nextlevel = True And UBound(cmd_typed_split) = 7 Then
                     ' "Incomplete Command" stays as the result unless the eighth-level end check
                     ' overwrites it.
                     cmd_status = "Incomplete Command"
-                    leaf_stmt = rdr.Item("leaf_stmt")
-                    blnnextcmd = rdr.Item("nextcmd_same_hierarchy")
+                    leaf_stmt = row_leaf
+                    blnnextcmd = row_nextcmd
                     Call checkfor_endcommandin_eighthlevel(leaf_stmt, blnnextcmd)
                 End If
             End If
