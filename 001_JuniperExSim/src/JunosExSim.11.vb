@@ -79,6 +79,7 @@ Partial Public Class JunosExSim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, cmd_typed_split5156, cmd_typed_split(6)) = False Then
                         statementpathcheck = False
+                        cmd_reader.Close()
                         Exit Sub
                     End If
                 Else
@@ -90,10 +91,12 @@ Partial Public Class JunosExSim
                 If cmd_reader.Item("nextlevel") = True And UBound(cmd_typed_split) > 6 Then
                     cmdindex(6) = cmd_reader.Item("cmd_index")
                     leaf_stmt = cmd_reader.Item("leaf_stmt")
+                    cmd_reader.Close()
                     check_commandinseventhlevel(leaf_stmt)
                     Exit Sub
                 ElseIf cmd_reader.Item("nextlevel") = False And UBound(cmd_typed_split) >= 7 Then
                     cmd_status = "Command Not Found"
+                    cmd_reader.Close()
                     Exit Sub
                 ElseIf cmd_reader.Item("nextlevel") = False And UBound(cmd_typed_split) = 6 Then
                     If cmd_typed_split(0) = "edit" And cmd_reader.Item("leaf_stmt") = True Then
@@ -112,6 +115,7 @@ Partial Public Class JunosExSim
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                             If config_rename_check(routvbles, cmd_typed_split5156, cmd_typed_split(6)) = False Then
                                 statementpathcheck = False
+                                cmd_reader.Close()
                                 Exit Sub
                             Else
 
@@ -128,6 +132,7 @@ Partial Public Class JunosExSim
                     chkaftr_nthlvl = cmd_reader.Item("nextcmd_same_hierarchy")
                     checkfor_endcommandin_seventhlevel(leaf_stmt, chkaftr_nthlvl)
                 End If
+                cmd_reader.Close()
             Else
             End If
         Else
@@ -181,6 +186,7 @@ Partial Public Class JunosExSim
                 commands(9) = cmd_reader.Item("command")
                 cmd_smae_hier(9) = cmd_reader.Item("nextcmd_same_hierarchy")
                 blnLeafStmt(9) = cmd_reader.Item("leaf_stmt")
+                cmd_reader.Close()
                 ChkForHieriarchy(cmd_smae_hier(9), blnLeafStmt(9), 9)
                 For i = 0 To UBound(routvbles)
                     routvbles(i) = ""
@@ -262,6 +268,7 @@ Partial Public Class JunosExSim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, cmd_typed_split123, cmd_typed_split(3)) = False Then
                         statementpathcheck = False
+                        cmd_reader.Close()
                         Exit Sub
                     Else
 
@@ -276,10 +283,12 @@ Partial Public Class JunosExSim
                 If cmd_reader.Item("nextlevel") = True And UBound(cmd_typed_split) > 3 Then
                     cmdindex(3) = cmd_reader.Item("cmd_index")
                     leaf_stmt = cmd_reader.Item("leaf_stmt")
+                    cmd_reader.Close()
                     check_commandinfourthlevel(leaf_stmt)
                     Exit Sub
                 ElseIf cmd_reader.Item("nextlevel") = False And UBound(cmd_typed_split) >= 4 Then
                     cmd_status = "Command Not Found"
+                    cmd_reader.Close()
                     Exit Sub
                 ElseIf cmd_reader.Item("nextlevel") = False And UBound(cmd_typed_split) = 3 Then
                     If cmd_typed_split(0) = "edit" And cmd_reader.Item("leaf_stmt") = True Then
@@ -306,6 +315,7 @@ Partial Public Class JunosExSim
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                             If config_rename_check(routvbles, cmd_typed_split123, cmd_typed_split(3)) = False Then
                                 statementpathcheck = False
+                                cmd_reader.Close()
                                 Exit Sub
                             Else
 
@@ -320,6 +330,7 @@ Partial Public Class JunosExSim
                     chkaftr_nthlvl = cmd_reader.Item("nextcmd_same_hierarchy")
                     checkfor_endcommandin_fourthlevel(leaf_stmt, chkaftr_nthlvl)
                 End If
+                cmd_reader.Close()
             Else
             End If
         Else
