@@ -291,7 +291,7 @@ Partial Public Class JunosExSim
             ' These two words are resolved to the first row read instead of being treated as
             ' ambiguous. Any other ambiguous prefix adds nothing.
             If select_cmd2 = "rip" Or select_cmd2 = "ospf" Then
-                newcmd = New OleDb.OleDbCommand(query_command2, con)
+                newcmd = New OleDb.OleDbCommand(query_command2 & "ORDER BY commands2.command", con)
                 newcmd.Parameters.AddWithValue("@command", select_cmd)
                 result = newcmd.ExecuteReader()
                 result.Read()
@@ -311,6 +311,7 @@ Partial Public Class JunosExSim
                     cmd_help = check_nextlevelhelpcommand_forseclevel1(cmd_typed, leaf_stmt, next_command_sameh)
                 ElseIf result("nextlevel") = False And UBound(cmd_typed_split) > 2 Then
                 End If
+                result.Close()
             End If
         ElseIf count = 1 Then
             newcmd = New OleDb.OleDbCommand(query_command2, con)
