@@ -246,7 +246,7 @@ anglebrac_helpcmd_ifrowcount_1:
         Dim Rst As OleDb.OleDbDataReader
         Dim cmd6_typed As String = cmd_typed_split(6) & "%"
         Dim nextcmd_same_hierarchy As Boolean
-        Dim cmd_option_joined As String = "'"
+        Dim cmd_option_joined As String = " "
         Dim rowcount As Integer
 
         Dim Sql As String
