@@ -233,9 +233,9 @@ jump_end:
                     " and ref in(select commands1.cmd_index from commands1 where commands1.cmd_index like '" & cmdindex(1) & "'))))))))) "
 
             cmd = New OleDbCommand(strSQL, con)
-            ' Unlike the other lookups, no % is added here, so a row is counted only when its
-            ' command is the whole typed word, not a longer word starting with it.
-            cmd.Parameters.AddWithValue("@command", cmd_typed_split(10))
+            ' As in the other lookups, the % is added, so a row is counted when its command is
+            ' the whole typed word or a longer word starting with it.
+            cmd.Parameters.AddWithValue("@command", quantifier_value)
             readercmd = cmd.ExecuteReader
 
             'Error checking for no command entered in the hierarchy level
@@ -256,7 +256,7 @@ jump_end:
                 If UBound(cmd_typed_split) = 10 Then
 
                     cmd = New OleDbCommand(strSQL, con)
-                    cmd.Parameters.AddWithValue("@command", cmd_typed_split(10))
+                    cmd.Parameters.AddWithValue("@command", quantifier_value)
                     readercmd = cmd.ExecuteReader
                     Do While readercmd.Read
                         If readercmd.Item("leaf_stmt") = False Or cmd_typed_split(0) <> "edit" Then
@@ -276,7 +276,7 @@ jump_end:
 
             ElseIf rowc = 1 Then
                 cmd = New OleDbCommand(strSQL, con)
-                cmd.Parameters.AddWithValue("@command", cmd_typed_split(10))
+                cmd.Parameters.AddWithValue("@command", quantifier_value)
                 readercmd = cmd.ExecuteReader
                 readercmd.Read()
                 If UBound(cmd_typed_split) = 10 Then
