@@ -100,13 +100,14 @@ Partial Public Class JunosExSim
             ElseIf device_cat = "EX2200-24P-4G" And commands(0) = "poe" Then
                 ' A second number above 0, as in "ge-0/1/0", marks an uplink port. This branch
                 ' can only clear the result, never set it.
-                If intname_val_split(1) > 0 Then
+                If UBound(intname_val_split) >= 1 AndAlso intname_val_split(1) > 0 Then
                     check_intandneighname = False
                     cmd_status = "This command is not supported for uplink ports"
                 End If
             End If
         Else : cmd_status = cmd_status & "or particular interface not found for this router/switch"
         End If
+        reader12.Close()
     End Function
     Private Function check_ldpprotocolenabled() As String
         Dim cmd14 As OleDbCommand, reader14 As OleDbDataReader, mpls_det As Boolean, discont_vals() As String, mpls_dets As OleDbDataReader
