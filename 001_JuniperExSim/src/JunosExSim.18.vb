@@ -35,6 +35,7 @@ Partial Public Class JunosExSim
                 cmd_help = cmd_help & Space(40 - Len(re.Item("command"))) & re.Item("command_desc")
             End If
         Loop
+        re.Close()
         Return cmd_help
     End Function
     ''' <summary>
