@@ -54,6 +54,7 @@ Partial Public Class JunosExSim
                 ' check on failure. Any other verb writes the value into it.
                 If (cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate") Then
                     If config_rename_check(routvbles, configline, cmd_typed_split(8)) = False Then
+                        reader_1.Close()
                         statementpathcheck = False
                         Exit Sub
                     End If
@@ -145,6 +146,7 @@ Partial Public Class JunosExSim
 
                 If (cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate") Then
                     If config_rename_check(routvbles, configline, cmd_typed_split(5)) = False Then
+                        reader_1.Close()
                         statementpathcheck = False
                         Exit Sub
                     End If
@@ -224,6 +226,7 @@ Partial Public Class JunosExSim
 
                 If (cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate") Then
                     If config_rename_check(routvbles, configline, cmd_typed_split(4)) = False Then
+                        reader_1.Close()
                         statementpathcheck = False
                         Exit Sub
                     End If
@@ -303,6 +306,7 @@ Partial Public Class JunosExSim
 
                 If (cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate") Then
                     If config_rename_check(routvbles, configline, cmd_typed_split(9)) = False Then
+                        reader_1.Close()
                         statementpathcheck = False
                         Exit Sub
                     End If
