@@ -110,7 +110,9 @@ Partial Public Class JunosExSim
         bridgecmd = New OleDbCommand("select neighbor_name from neighbors_temp where neighbor_name = ? and dev_num = " & CStr(intdevno), con)
         bridgecmd.Parameters.AddWithValue("?", strNeigName & "")
         bridgedata = bridgecmd.ExecuteReader()
-        If (Not bridgedata.HasRows()) Then
+        Dim neighExists As Boolean = bridgedata.HasRows()
+        bridgedata.Close()
+        If (neighExists) Then
             bridgecmd = New OleDbCommand("DELETE * from neighbors_temp where neighbor_name = ? and dev_num = " & CStr(intdevno), con)
             bridgecmd.Parameters.AddWithValue("?", strNeigName & "")
             bridgecmd.ExecuteNonQuery()
