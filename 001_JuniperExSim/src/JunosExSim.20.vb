@@ -58,6 +58,7 @@ Partial Public Class JunosExSim
                     ' whole check at once.
                     If config_rename_check(routvbles, routstmt, cmd_typed_split(2)) = False Then
                         statementpathcheck = False
+                        ObjdbRead.Close()
                         Exit Sub
                     End If
                 Else
@@ -88,6 +89,8 @@ Partial Public Class JunosExSim
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                             If config_rename_check(routvbles, routstmt, "") = False Then
                                 statementpathcheck = False
+                                objrdr2.Close()
+                                ObjdbRead.Close()
                                 Exit Sub
                             End If
                         Else
@@ -166,7 +169,7 @@ Partial Public Class JunosExSim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, routstmt, cmd_typed_split(7)) = False Then
                         statementpathcheck = False
-                        Exit Sub
+                        Exit Do
                     End If
                 Else
                     config_modify(routvbles, routstmt, cmd_typed_split(7))
@@ -180,12 +183,12 @@ Partial Public Class JunosExSim
                     Dim nextcmd_samehier As Boolean
                     nextcmd_samehier = ObjdbRead("nextcmd_same_hierarchy")
                     checkfor_endcommandin_eighthlevel(blnIncompcmd, nextcmd_samehier)
-                    Exit Sub
+                    Exit Do
                 ElseIf ObjdbRead("nextlevel") = False And (UBound(cmd_typed_split) >= 8) Then
-                    Exit Sub
+                    Exit Do
                 ElseIf ObjdbRead("nextlevel") = False And (UBound(cmd_typed_split) = 7) Then
                     cmd_status = ""
-                    Exit Sub
+                    Exit Do
                 ElseIf ObjdbRead("nextlevel") = True And (UBound(cmd_typed_split) > 7) Then
                     cmd_status = ""
                 End If
@@ -196,6 +199,7 @@ Partial Public Class JunosExSim
                 End If
             End If
         Loop
+        ObjdbRead.Close()
     End Sub
     ''' <summary>
     ''' Checks word 6 against placeholder entries under the path cmdindex(1) to cmdindex(5). It
@@ -244,6 +248,7 @@ Partial Public Class JunosExSim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, routstmt, cmd_typed_split(6)) = False Then
                         statementpathcheck = False
+                        ObjdbRead.Close()
                         Exit Sub
                     End If
                 Else
@@ -318,6 +323,7 @@ Partial Public Class JunosExSim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, routstmt, cmd_typed_split(10)) = False Then
                         statementpathcheck = False
+                        ObjdbRead.Close()
                         Exit Sub
                     End If
                 Else
