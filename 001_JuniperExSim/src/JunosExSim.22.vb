@@ -38,7 +38,9 @@ Partial Public Class JunosExSim
                                   "(select commands1.cmd_index from commands1 where commands1.cmd_index like '" & cmdindex(1) & "')) ", con)
 
         precmddat = oblcmd.ExecuteReader
-        If precmddat.HasRows() Then
+        Dim blnEndFound As Boolean = precmddat.HasRows()
+        precmddat.Close()
+        If blnEndFound Then
             cmd_status = ""
             ' With cmd_smae_hier(0) set, the statement is keyed by the first two command words;
             ' otherwise by the first word alone. Nothing is added when blnLeafStmt(0) is True.
@@ -177,6 +179,7 @@ Partial Public Class JunosExSim
                             ' loop with the result False.
                             checkfor_ipaddress_format = False
                             If check_ip_arr(i) <> "" Then
+                                If number_check(check_ip_arr(i)) = False Then Exit For
 
                                 If CDbl(check_ip_arr(i)) >= 0 And CDbl(check_ip_arr(i)) <= 255 And identifier <> "<area-id>" Then
                                     checkfor_ipaddress_format = True
@@ -213,6 +216,7 @@ Partial Public Class JunosExSim
                     checkfor_ipaddress_format = False
                     cmd_status = cmd_status & " " & "or neighbor ip address is not configured"
                 End If
+                precmddat.Close()
 
             End If
         End If
@@ -293,6 +297,7 @@ Partial Public Class JunosExSim
         Else
             checkintnamefordevexists = False
         End If
+        precmddat.Close()
 
 
     End Function
