@@ -85,12 +85,16 @@ Partial Public Class JunosExSim
             Else
                 Dim ip_temp As String
                 ' Backtrack: drop the top candidate and cut path just before that IP. A match at
-                ' index 0 leaves path empty.
+                ' index 0 leaves one empty slot.
                 ip_temp = IpAddress(k)
                 k = k - 1
                 For l_p = 0 To UBound(path)
                     If path(l_p) = ip_temp Then
-                        ReDim Preserve path(l_p - 1)
+                        If l_p = 0 Then
+                            ReDim path(0)
+                        Else
+                            ReDim Preserve path(l_p - 1)
+                        End If
                         Exit For
                     End If
                 Next l_p
@@ -122,7 +126,11 @@ Partial Public Class JunosExSim
             k = k - 1
             For l = 0 To UBound(path)
                 If path(l) = ip_temp Then
-                    ReDim Preserve path(l - 1)
+                    If l = 0 Then
+                        ReDim path(0)
+                    Else
+                        ReDim Preserve path(l - 1)
+                    End If
                     Exit For
                 End If
             Next l
@@ -310,14 +318,14 @@ Partial Public Class JunosExSim
 
                 strConfigFile1 = gstrpath & "\jconfig_tmp.jcf"
                 If File.Exists(strBootFileName) Then
-                    Dim swBootFile As StreamWriter = New StreamWriter(strBootFileName)
+                    Dim swBootFile As StreamWriter = New StreamWriter(strConfigFile1)
                     swBootFile.Write(strConfigFile)
                     swBootFile.Close()
                 End If
 
                 Dim strConfigFile2 As String = gstrpath & "\jconfig_tmp1.jcf"
                 If File.Exists(strBootFileName) Then
-                    Dim swBootFile As StreamWriter = New StreamWriter(strBootFileName)
+                    Dim swBootFile As StreamWriter = New StreamWriter(strConfigFile2)
                     swBootFile.Write(strConfigFile)
                     swBootFile.Close()
                 End If
@@ -415,7 +423,7 @@ Partial Public Class JunosExSim
             If des_ip <> "" Then
                 cmd_status = "Trying " & des_ip & vbCrLf & "% Destination unreachable; gateway or host down"
             Else
-                cmd_status = "Trying " & commands(1) & vbCrLf & "% Destination unreachable; gateway or host down"
+                cmd_status = "Trying " & If(commands(1) = "mpls" And commands(2) = "ip", commands(3), commands(1)) & vbCrLf & "% Destination unreachable; gateway or host down"
             End If
         ElseIf commands(1) = "mpls" And commands(2) = "ip" Then
             ' An MPLS ping succeeds only if the route was found and MPLS is enabled on every path.
@@ -579,7 +587,7 @@ Partial Public Class JunosExSim
             If des_ip <> "" Then
                 cmd_status = "Trying " & des_ip & vbCrLf & "% Destination unreachable; gateway or host down"
             Else
-                cmd_status = "Trying " & commands(1) & vbCrLf & "% Destination unreachable; gateway or host down"
+                cmd_status = "Trying " & If(commands(1) = "mpls" And commands(2) = "ip", commands(3), commands(1)) & vbCrLf & "% Destination unreachable; gateway or host down"
             End If
         End If
     End Sub
