@@ -43,11 +43,13 @@ Partial Public Class JunosExSim
         'add "Begin " for system device
         fix_str = "Begin " & fix_str
 
-        ' Every pass reads jconfig_tmp.jcf and rewrites jconfig_tmp1.jcf from the start; the copy
-        ' back to jconfig_tmp.jcf runs once, after the loop.
+        ' Every pass reads jconfig_tmp.jcf and rewrites jconfig_tmp1.jcf from the start; each pass
+        ' then copies jconfig_tmp1.jcf back to jconfig_tmp.jcf so the next pass sees its edits.
         For ii_tobe_enterd = 0 To UBound(router_vbles)
 
             If router_vbles(ii_tobe_enterd) <> "" Then
+                added_cmdstr = ""
+                configured_already = 0
                 'temprorary filw 
                 ff_jconfig_tmp = FreeFile()
                 FileOpen(ff_jconfig_tmp, gstrpath & "\jconfig_tmp.jcf", OpenMode.Input)
@@ -166,7 +168,7 @@ Partial Public Class JunosExSim
                                                     PrintLine(ff_jconfig_tmp1, vble_line)
                                                     PrintLine(ff_jconfig_tmp1, nextLine)
 
-                                                    While Not EOF(1)
+                                                    While Not EOF(ff_jconfig_tmp)
                                                         nextLine = LineInput(ff_jconfig_tmp)
                                                         PrintLine(ff_jconfig_tmp1, nextLine)
                                                     End While
@@ -208,6 +210,7 @@ Partial Public Class JunosExSim
                 FileClose(ff_jconfig_tmp)
 
                 FileClose(ff_jconfig_tmp1)
+                FileCopy(gstrpath & "\jconfig_tmp1.jcf", gstrpath & "\jconfig_tmp.jcf")
             End If
 
         Next
@@ -294,9 +297,9 @@ Partial Public Class JunosExSim
                             Next
                         End If
 
-                        ' There is no last-word check here, so any path that appears inside
-                        ' search_string matches.
-                        If InStr(search_string, cmd_typed) <> 0 And configured_already = 0 Then
+                        ' A whole-word prefix test, so ge-0/0/1 is not taken as part of the
+                        ' path to ge-0/0/10.
+                        If InStr(search_string & " ", cmd_typed & " ") = 1 And configured_already = 0 Then
                             added_cmdstr = cmd_typed
                             ReDim Preserve cmds_show(UBound(cmds_show) + 1)
                             cmds_show(UBound(cmds_show)) = nextLine
