@@ -52,11 +52,11 @@ Partial Public Class JunosExSim
                                 ' cnt counts how deep the scan is inside blocks off the
                                 ' searched path; their lines are ignored until matching End
                                 ' lines bring it back to 0.
-                                If InStr(search_string, bb) <> 0 And cnt = 0 Then
+                                If InStr(search_string & " ", bb & " ") = 1 And cnt = 0 Then
 
                                     searched_line = bb
                                     ' Compare mode 1 is text comparison, so this exact match
-                                    ' ignores case, while the InStr containment test above
+                                    ' ignores case, while the InStr prefix test above
                                     ' does not.
                                     If StrComp(search_string, bb, 1) = 0 Then
                                         Do
@@ -305,6 +305,7 @@ Partial Public Class JunosExSim
             If rd2.Item(0) = "T" Or rd2.Item(0) = "S" Then
                 check = False
                 CreateVirtualLink = "Stub areas cannot act as transit areas"
+                rd2.Close()
                 Exit Function
             End If
         Loop
@@ -370,6 +371,7 @@ Partial Public Class JunosExSim
                         cmd2.Parameters.AddWithValue("?", rd2.Item(0))
                         cmd2.ExecuteNonQuery()
                     Loop
+                    rd2.Close()
                     ' Later entries shift left over the matched pair and the last slot is
                     ' dropped. The array never shrinks below one element.
                     For j = i To UBound(gstrVLinkPair) - 1
