@@ -51,12 +51,12 @@ Partial Public Class JunosExSim
                                 L = L + 1
                             End If
                         ElseIf InStr(String1, "End") Then
+                            j = j + 1
                             If L = j Then
                                 PrintLine(fileout, string2)
                                 Exit Do
                             Else
                                 PrintLine(fileout, string2)
-                                j = j + 1
                             End If
                         ElseIf InStr(String1, "Begin") = 0 And InStr(String1, "End") = 0 Then
                             PrintLine(fileout, string2)
@@ -97,9 +97,9 @@ Partial Public Class JunosExSim
                             End If
                             ' tmp1 is the nesting depth inside blocks that are not on the search
                             ' path, and only Begin lines at depth 0 are tested. InStr makes this a
-                            ' substring test, so a partial match only extends matchstr. The reset
+                            ' whole-word prefix test, so a partial match only extends matchstr. The reset
                             ' below needs a case-insensitive exact match.
-                            If InStr(search_string, tmpstr) <> 0 And tmp1 = 0 Then
+                            If InStr(search_string & " ", tmpstr & " ") = 1 And tmp1 = 0 Then
                                 matchstr = tmpstr
                                 If StrComp(search_string, tmpstr, CompareMethod.Text) = 0 Then
                                     L = L + 1
@@ -119,12 +119,12 @@ Partial Public Class JunosExSim
                                                 L = L + 1
                                             End If
                                         ElseIf InStr(String1, "End") Then
+                                            j = j + 1
                                             If L = j Then
                                                 PrintLine(fileout, string2)
                                                 Exit Do
                                             Else
                                                 PrintLine(fileout, string2)
-                                                j = j + 1
                                             End If
                                         ElseIf InStr(String1, "Begin") = 0 And InStr(String1, "End") = 0 Then
                                             PrintLine(fileout, string2)
@@ -216,6 +216,7 @@ Partial Public Class JunosExSim
         If myReader.HasRows = True Then
             myReader.Read()
             vstp_ports_count = myReader(0)
+            myReader.Close()
             If vstp_ports_count > 1 Then
                 proctosel_desport_forvstp(vlannum)
             Else
@@ -435,6 +436,7 @@ Partial Public Class JunosExSim
                     If reader1.HasRows = False Then
                         exportcheck = False
                         reader1.Close()
+                        reader.Close()
                         Return exportcheck
                     Else
                         While reader1.Read()
