@@ -54,11 +54,13 @@ Partial Public Class JunosExSim
         Dim nxt_devnum As Integer = function_toretdevicenumber(strnxtdev)
         Dim cmd_loop_add_neg As New OleDbCommand("select interface_ip from interface_details_pmt where dev_num=" & nxt_devnum & " and interface_name ='lo0'", con)
         Dim reader_loop_add_neg As OleDbDataReader = cmd_loop_add_neg.ExecuteReader
+        Dim loop_add_neg As String = ""
         If reader_loop_add_neg.HasRows Then
             reader_loop_add_neg.Read()
-            Return reader_loop_add_neg(0)
+            loop_add_neg = reader_loop_add_neg(0)
         End If
-        Return ""
+        reader_loop_add_neg.Close()
+        Return loop_add_neg
     End Function
     ''' <summary>
     ''' Builds MPLS label table rows for the neighbour's MPLS-enabled interfaces, excluding the one
@@ -165,6 +167,7 @@ Partial Public Class JunosExSim
             End If
             If reader_nexthop(1) = des_ip And fifnup And fintif Then
                 flagint = True
+                reader_nexthop.Close()
                 Return flagint
             End If
         End While
@@ -286,6 +289,7 @@ Partial Public Class JunosExSim
                 If reader_nexthop1(1) = des_ip And fifnup And intmplspolicy Then
                     preflg = True
                     concatenatestr = preflg & "#" & k
+                    reader_nexthop1.Close()
                     Return concatenatestr
                 End If
             End While
@@ -300,7 +304,11 @@ Partial Public Class JunosExSim
                 k = k - 1
 
                 uip_index2 = UBound(path) - 1
-                ReDim Preserve path(uip_index2)
+                If uip_index2 < 0 Then
+                    ReDim path(0)
+                Else
+                    ReDim Preserve path(uip_index2)
+                End If
                 concatenatestr = preflg & "#" & k
                 Return concatenatestr
             End If
@@ -329,6 +337,7 @@ Partial Public Class JunosExSim
             cmd_policy1 = New OleDbCommand("select * from then_actions_pmt where dev_num=" & dev_num & " and policy_name=?", con)
             cmd_policy1.Parameters.AddWithValue("?", policy_reader(1).ToString)
             policy_reader1 = cmd_policy1.ExecuteReader
+            thenpolicy = ""
             If policy_reader1.HasRows Then
                 policy_reader1.Read()
                 thenpolicy = Space(20) + "then{" + vbCrLf + Space(25) & policy_reader1(3) & vbCrLf + Space(20) + "}"
@@ -345,11 +354,14 @@ Partial Public Class JunosExSim
         Dim cmd_staticroutes As New OleDbCommand("select * from static_routes_pmt where dev_num=" & intdevnum, con)
         Dim reader_staticroutes As OleDbDataReader = cmd_staticroutes.ExecuteReader
         If reader_staticroutes.HasRows Then
-            reader_staticroutes.Read()
-            Dim destip As String = reader_staticroutes(0)
-            Dim netwm As String = reader_staticroutes(1)
-            Dim nxthop As String = reader_staticroutes(2)
-            staticroutes = Space(10) + "static{" + vbCrLf + Space(15) + "route " & destip & "/" & netwm & " next-hop " & nxthop & vbCrLf + Space(10) + "}"
+            staticroutes = Space(10) + "static{"
+            While reader_staticroutes.Read()
+                Dim destip As String = reader_staticroutes(0)
+                Dim netwm As String = reader_staticroutes(1)
+                Dim nxthop As String = reader_staticroutes(2)
+                staticroutes = staticroutes + vbCrLf + Space(15) + "route " & destip & "/" & netwm & " next-hop " & nxthop
+            End While
+            staticroutes = staticroutes + vbCrLf + Space(10) + "}"
             fetch_staticroutedet = staticroutes
         Else
             staticroutes = ""
