@@ -218,6 +218,7 @@ Partial Public Class JunosExSim
         Else
             routvbles(3) = ""
         End If
+        reader.Close()
 
 
     End Sub
@@ -316,6 +317,7 @@ Partial Public Class JunosExSim
                 tmpdevname = system_device
                 Do While Not EOF(filehandle)
                     strstring = FileSystem.LineInput(filehandle)
+                    If InStr(strstring, "Begin ") = 1 Then Exit Do
 
                     ' The interface header must match exactly, including its ten leading spaces.
                     ' It is only accepted while tmpdevname still holds the device, and clearing
@@ -339,7 +341,7 @@ Partial Public Class JunosExSim
         Loop
         FileClose(filehandle)
         ' Drops the first 23 characters of the speed line and keeps what follows.
-        retstring = vb.Right(retstring, Len(retstring) - 23)
+        retstring = vb.Right(retstring, Math.Max(Len(retstring) - 23, 0))
         retstring = Trim(retstring)
         Return retstring
     End Function
@@ -414,14 +416,17 @@ Partial Public Class JunosExSim
         While bgpreader1.Read = True
             stroutput = stroutput & vbCrLf & Space(15) & "group " & bgpreader1(0) & "{" & vbCrLf & Space(20) & "type " & bgpreader1(1)
 
-            bgpcmd = New OleDbCommand("select peer_address,peer_as from BGP_negdetails_pmt where dev_num=" & intdevnum, con)
+            bgpcmd = New OleDbCommand("select peer_address,peer_as from BGP_negdetails_pmt where dev_num=" & intdevnum & " and group_name=?", con)
+            bgpcmd.Parameters.AddWithValue("?", bgpreader1(0))
             bgpreader = bgpcmd.ExecuteReader
+            oldpeeras = 0
             While bgpreader.Read = True
-                ' oldpeeras carries over across peers and across groups. Only the first peer read
-                ' prints peer-as at group level; later peers with the same AS print a bare
-                ' neighbor line, and peers with a different AS get their own peer-as block.
+                ' oldpeeras holds the group-level AS, taken from the group's first peer. Later
+                ' peers with that AS print a bare neighbor line, and peers with a different AS get
+                ' their own peer-as block.
                 If oldpeeras = 0 Then
                     stroutput = stroutput & vbCrLf & Space(20) & "peer-as " & bgpreader(1) & vbCrLf & Space(20) & "neighbor " & bgpreader(0)
+                    oldpeeras = bgpreader(1)
                 ElseIf oldpeeras <> 0 Then
                     If bgpreader(1) = oldpeeras Then
                         stroutput = stroutput & vbCrLf & Space(20) & "neighbor " & bgpreader(0)
@@ -429,7 +434,6 @@ Partial Public Class JunosExSim
                         stroutput = stroutput & vbCrLf & Space(20) & "neighbor " & bgpreader(0) & " {" & vbCrLf & Space(25) & "peer-as " & bgpreader(1) & vbCrLf & Space(20) & "}"
                     End If
                 End If
-                oldpeeras = bgpreader(1)
             End While
             bgpreader.Close()
             stroutput = stroutput & vbCrLf & Space(15) & "}"
