@@ -37,6 +37,7 @@ Partial Public Class JunosExSim
                 ' With exactly three words, only what may follow is looked up.
                 If ((cmdreader("nextlevel") = True) And (cmd_typed_words = 3)) Then
                     cmdindex(3) = cmdreader(0)
+                    cmdreader.Close()
                     Return check_nextcommandin_fifthlevel()
                 End If
                 ' Only the first placeholder that accepts the word is used, and later rows are not
