@@ -264,24 +264,24 @@ Partial Public Class JunosExSim
             If static_routeinfo <> "" Then
                 functo_retroutingoptionsdet = "     routing-options{" & vbNewLine _
                     & Space(10) & "autonomous-system " & localaS_no & vbNewLine _
-                    & Space(10) & "router-id" & routerid & vbNewLine _
+                    & Space(10) & "router-id " & routerid & vbNewLine _
                     & static_routeinfo & vbNewLine _
                     & Space(5) & "}"
             Else
                 functo_retroutingoptionsdet = "     routing-options{" & vbNewLine _
                     & Space(10) & "autonomous-system " & localaS_no & vbNewLine _
-                    & Space(10) & "router-id" & routerid & vbNewLine _
+                    & Space(10) & "router-id " & routerid & vbNewLine _
                     & Space(5) & "}"
             End If
         ElseIf localaS_no = 0 And routerid <> "UA" Then
             If static_routeinfo <> "" Then
                 functo_retroutingoptionsdet = "     routing-options{" & vbNewLine _
-                    & Space(10) & "router-id" & routerid & vbNewLine _
+                    & Space(10) & "router-id " & routerid & vbNewLine _
                     & static_routeinfo & vbNewLine _
                     & Space(5) & "}"
             Else
                 functo_retroutingoptionsdet = "     routing-options{" & vbNewLine _
-                    & Space(10) & "router-id" & routerid & vbNewLine _
+                    & Space(10) & "router-id " & routerid & vbNewLine _
                     & Space(5) & "}"
             End If
 
