@@ -176,10 +176,11 @@ Partial Public Class JunosExSim
             Else
                 strvlanname = "Default"
             End If
-            ' Space throws on a negative count, so interface and VLAN names longer than 18
-            ' characters fail here. For example, "ge-0/0/1.0" has 10 characters and gets 8 spaces.
+            strocket.Close()
+            ' Interface and VLAN names of 18 characters or more get no padding. For example,
+            ' "ge-0/0/1.0" has 10 characters and gets 8 spaces.
             ' "up" gets 5 spaces, keeping State 7 wide.
-            strtoret = strtoret & strinterface & Space(18 - Len(strinterface)) & strstat & Space(7 - Len(strstat)) & strvlanname & Space(18 - Len(strvlanname)) & "unblocked" & vbCrLf
+            strtoret = strtoret & strinterface & Space(Math.Max(0, 18 - Len(strinterface))) & strstat & Space(7 - Len(strstat)) & strvlanname & Space(Math.Max(0, 18 - Len(strvlanname))) & "unblocked" & vbCrLf
         End While
         rs.Close()
         Return strtoret
@@ -206,6 +207,8 @@ Partial Public Class JunosExSim
         intdevnum = function_toretdevicenumber(system_device)
         strtoret = "Destination           Type  RtRef   Next hop              Type   Index  NhRef   Netif" & vbCrLf
         cmd = New OleDbCommand("select interface_name,next_dev,next_interface_name,next_interface_ip from interface_details_pmt where dev_num=" & intdevnum & " and next_dev<>'UA'", con)
+        Dim anympls As Boolean = False
+        Dim anyplain As Boolean = False
         rs = cmd.ExecuteReader()
         While rs.Read
             strdestroute = rs.Item(0)
@@ -215,16 +218,16 @@ Partial Public Class JunosExSim
             ' A row is added only when checkmplsenabledonthedevice returns True.
             If checkmplsenabledonthedevice(intdevnum, strdestroute) = True Then
                 strtoret = strtoret & fetch_negipnetworkaddrdet(structnextdev, structaddofnext, strdestroute)
+                anympls = True
             Else
-                ' A row without MPLS empties the whole reply, header included. Later rows can
-                ' append again, but earlier rows stay lost.
-                strtoret = ""
+                ' A row without MPLS is skipped, and earlier rows are kept.
+                anyplain = True
             End If
         End While
         rs.Close()
-        ' The header alone is not empty, so with no neighbour rows the address pass still runs. It
-        ' is skipped only when the last row without MPLS emptied the text and no later row added
-        ' any.
+        ' Neighbour rows none of which has MPLS give an empty reply.
+        If anyplain And Not anympls Then strtoret = ""
+        ' The header alone is not empty, so with no neighbour rows the address pass still runs.
         If strtoret <> "" Then
             cmd = New OleDbCommand("select interface_ip,interface_mask from interface_details_pmt where dev_num=" & intdevnum & " and interface_ip<>'UA'", con)
             rs = cmd.ExecuteReader()
@@ -264,11 +267,12 @@ Partial Public Class JunosExSim
         rs = cmd.ExecuteReader()
         While rs.Read
             stradintname = rs.Item(0)
+            strintnametostore = ""
             strintencap = fndspeedofinterfacetype(stradintname)
             If strintencap <> "unassigned" Then strintencap = strintencap & "bps"
             ' Names without "-" skip the type mapping, and only "Ethernet0" gets a type of its
-            ' own. strintnametostore is not reset per row, so an unmatched name or prefix keeps
-            ' the previous row's type.
+            ' own. strintnametostore is reset per row, so an unmatched name or prefix shows no
+            ' type.
             strarr = Split(stradintname, "-")
             If UBound(strarr) > 0 Then
                 strarr(0) = Trim(strarr(0))
