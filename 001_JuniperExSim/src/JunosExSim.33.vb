@@ -307,10 +307,10 @@ Partial Public Class JunosExSim
                     RetValue = RetValue & vbCrLf & interfacename & Space(15 - Len(interfacename)) & "up" & Space(5) & "<none>"
                 End If
             End While
-            dev_reader.Close()
         Else
             RetValue = "MPLS not configured"
         End If
+        dev_reader.Close()
         Return RetValue
     End Function
     Private Function functoret_ospfdatabase_det() As String
@@ -343,8 +343,9 @@ Partial Public Class JunosExSim
         While dms_reader.Read
             interface_ip = dms_reader(0)
             ' The i-th OSPF interface row is shown under the i-th distinct area, so query order
-            ' pairs interfaces with areas. There may be at most one more interface than areas.
-            ' That extra slot holds 0 and prints as area 0.0.0.0.
+            ' pairs interfaces with areas. Interfaces beyond the areas found get slots holding 0
+            ' and print as area 0.0.0.0.
+            If i > UBound(Area) Then ReDim Preserve Area(i)
             If Area(i) <> old_area Then
                 output_string = output_string & vbCrLf & "OSPF link state database, Area 0.0.0." & Area(i) & vbCrLf & "Type      ID                    Adv Rtr               Seq            Age   Opt   Cksum   Len" & vbCrLf & "Router    *" & interface_ip & Space(22 - Len(interface_ip) - 1) & interface_ip & Space(22 - Len(interface_ip)) & "0x80000002     215   0x20  0xfeec  28" & vbCrLf
             Else
@@ -407,6 +408,7 @@ Partial Public Class JunosExSim
             poemanage = dev_reader(1)
 
         End If
+        dev_reader.Close()
         gb = guard_band
         gbandmanag = poemanage
 
