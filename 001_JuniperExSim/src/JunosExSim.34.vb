@@ -169,6 +169,7 @@ Partial Public Class JunosExSim
                                   "" & "BLK" & Space(7 - Len("BLK")) &
                                   "" & "DIS" & vbCrLf
         End If
+        asel.Close()
 
         Return l_retstr
     End Function
@@ -458,6 +459,7 @@ Partial Public Class JunosExSim
         ifilnum = FreeFile()
         sdirpath = (gstrpath & "\" & "jconfig_pmt.jcf")
         FileOpen(ifilnum, sdirpath, OpenMode.Input)
+        Try
         Do While Not EOF(ifilnum)
             l_linerres = LineInput(ifilnum)
             ' The match is exact, so case and trailing spaces must agree with the file.
@@ -511,7 +513,9 @@ Partial Public Class JunosExSim
             End If
 
         Loop
-        FileClose(ifilnum)
+        Finally
+            FileClose(ifilnum)
+        End Try
         Return cmd_status
     End Function
 
