@@ -68,9 +68,8 @@ Partial Public Class JunosExSim
             dbsource1.Close()
 
             str_int = Microsoft.VisualBasic.Left(str_int, Len(str_int) - 1)
-            ' Names are padded to 20 columns. Space raises an error on a negative count, so a name
-            ' longer than 20 characters stops the listing.
-            s = s & vlanname & Space(20 - Microsoft.VisualBasic.Len(vlanname)) & dbsource.Item(0) & str_int & vbNewLine
+            ' Names are padded to 20 columns. A name longer than 20 characters gets no padding.
+            s = s & vlanname & Space(Math.Max(0, 20 - Microsoft.VisualBasic.Len(vlanname))) & dbsource.Item(0) & str_int & vbNewLine
         End While
         dbsource.Close()
         Return s
@@ -445,6 +444,8 @@ Partial Public Class JunosExSim
                     nm_help = nm_help & vbNewLine & dbsourc_om.Item("command")
                     nm_help = nm_help & Space(40 - Len(dbsourc_om.Item("command"))) & IIf(IsDBNull(dbsourc_om.Item("command_desc")), "", dbsourc_om.Item("command_desc"))
                 End While
+                dbsourc_om.Close()
+            Else
                 dbsourc_om.Close()
             End If
         End If
