@@ -248,6 +248,7 @@ Partial Public Class JunosExSim
             If drterm.HasRows = False Then
                 import_check = True
                 drterm.Close()
+                dr.Close()
                 Exit Function
             End If
             While drterm.Read()
@@ -285,6 +286,7 @@ Partial Public Class JunosExSim
                     End If
                     ' Leaves the term loop at the first qualifying term, so later terms never
                     ' override its decision.
+                    drpolicy.Close()
                     GoTo handling_accept_reject
                 End If
             End While
