@@ -115,7 +115,7 @@ Partial Public Class JunosExSim
             dtr29 = cmd.ExecuteReader()
             While dtr29.Read()
                 'to check whether area is connected to backbone.
-                cmd = New OleDbCommand("UPDATE area_temp SET con_to_backbone = false where dev_num = " & dtr29.Item(0), con)
+                cmd = New OleDbCommand("UPDATE area_temp SET con_to_backbone = false where area_num = " & dtr29.Item(0) & " and dev_num = " & intSDevInd, con)
                 cmd.ExecuteNonQuery()
             End While
             dtr29.Close()
@@ -161,11 +161,12 @@ Partial Public Class JunosExSim
             dtr29.Close()
             Exit Sub
         End If
-        cmd = New OleDbCommand("select ospf_index from ospf_neighbors_temp", con)
+        dtr29.Close()
+        cmd = New OleDbCommand("select max(ospf_index) from ospf_neighbors_temp", con)
         dtr29 = cmd.ExecuteReader
         If dtr29.HasRows Then
             dtr29.Read()
-            intOSPFNbrIndex = dtr29.Item(0)
+            intOSPFNbrIndex = IIf(IsDBNull(dtr29.Item(0)), 0, dtr29.Item(0))
         End If
         dtr29.Close()
         intOSPFNbrIndex = intOSPFNbrIndex + 1
@@ -570,6 +571,7 @@ Partial Public Class JunosExSim
         cmd1.Parameters.AddWithValue("?", system_device)
         cmd1.Parameters.AddWithValue("?", data.Item(1))
         cmd1.ExecuteNonQuery()
+        data.Close()
     End Sub
 
     'Procedure for Interface Details Modification
