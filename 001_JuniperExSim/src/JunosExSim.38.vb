@@ -30,6 +30,7 @@ Partial Public Class JunosExSim
         If dtrRes.HasRows Then
             dtrRes.Read()
             cmd_status = "This Address has already been assigned,please Choose another address"
+            dtrRes.Close()
 
         Else
             dtrRes.Close()
@@ -38,7 +39,7 @@ Partial Public Class JunosExSim
             cmd.Parameters.AddWithValue("@interface_ip", strIp)
             cmd.Parameters.AddWithValue("@interface_mask", strIpMask)
             cmd.Parameters.AddWithValue("@interface_name", interf_name)
-            cmd.ExecuteNonQuery()
+            Dim updated_rows As Integer = cmd.ExecuteNonQuery()
             ' Copies the new address onto every row that sees this interface as its far end. Those
             ' rows key the neighbour by device name, not by dev_num.
             cmd = New OleDbCommand("UPDATE interface_details_temp SET next_interface_ip  = ? ,next_interface_mask  = ? where next_interface_name = ? and next_dev = ? ", con)
@@ -53,7 +54,7 @@ Partial Public Class JunosExSim
             End If
             ' lo0 also gets a row of its own, with 'UA' in every neighbour column and protocol
             ' 'd'.
-            If interf_name = "lo0" Then
+            If interf_name = "lo0" And updated_rows = 0 Then
                 cmd = New OleDbCommand("insert into interface_details_temp(interface_name,interface_ip,int_status,interface_mask,next_dev,next_interface_name,next_interface_ip,next_interface_mask,interface_group,interface_protocol,dev_num) values (?,?," & True & ",?,'UA','UA','UA','UA','UA','d'," & devnum & ")", con)
                 cmd.Parameters.AddWithValue("@interface_name", interf_name)
                 cmd.Parameters.AddWithValue("@interface_ip", strIp)
@@ -80,6 +81,7 @@ Partial Public Class JunosExSim
         If UBound(test_ip_add) = 3 Then
             For i = 0 To UBound(test_ip_add) 'here i meanss three periods or 3 '.'
                 match_check = False
+                str_bool = False
                 temp_string = test_ip_add(i)
                 For j = 1 To Len(test_ip_add(i))
                     char_val = Strings.Left(temp_string, 1)
@@ -226,11 +228,11 @@ Partial Public Class JunosExSim
             new_ip = Split(max_count_Ip, ".")
             new_ip_1 = Split(dtrRes("interface_ip"), ".")
             If UBound(new_ip) = 3 And UBound(new_ip_1) = 3 Then
-                check_str = new_ip(0)
-                check_str_1 = new_ip_1(0)
+                check_str = new_ip(0).PadLeft(3, "0"c)
+                check_str_1 = new_ip_1(0).PadLeft(3, "0"c)
                 For i = 1 To 3
-                    check_str = check_str & new_ip(i)
-                    check_str_1 = check_str_1 & new_ip_1(i)
+                    check_str = check_str & new_ip(i).PadLeft(3, "0"c)
+                    check_str_1 = check_str_1 & new_ip_1(i).PadLeft(3, "0"c)
                 Next
                 If check_str < check_str_1 Then
                     max_count_Ip = dtrRes("interface_ip")
@@ -266,11 +268,11 @@ Partial Public Class JunosExSim
         ' Limits depend on the model, and any other device_cat always returns False. The value is
         ' not digit-checked first, so "18.6" is allowed here.
         If device_cat = "EX3200-24T" Or device_cat = "EX3200-24P" Then
-            If identifier_value >= 0 And identifier_value <= 18.6 Then
+            If IsNumeric(identifier_value) AndAlso (identifier_value >= 0 And identifier_value <= 18.6) Then
                 check = True
             End If
         ElseIf device_cat = "EX2200-24T-4G" Or device_cat = "EX2200-24P-4G" Then
-            If identifier_value >= 0 And identifier_value <= 30 Then
+            If IsNumeric(identifier_value) AndAlso (identifier_value >= 0 And identifier_value <= 30) Then
                 check = True
             End If
         End If
@@ -362,6 +364,7 @@ Partial Public Class JunosExSim
                 Else
                     pathbool = False
                     ' One hop without MPLS makes the whole set of paths fail.
+                    dtrRes.Close()
                     Exit For
 
                 End If
