@@ -137,6 +137,7 @@ Partial Public Class JunosExSim
                                     no_device = interfaceup_check(check_ip)
                                 End If
                                 If rs(1) = des_ip And no_device = True Then
+                                    rs.Close()
                                     Call calculate_path()
                                     Exit Sub
                                 End If
@@ -291,6 +292,7 @@ Partial Public Class JunosExSim
                                             no_device = interfaceup_check(check_ip)
                                         End If
                                         If rs(1) = des_ip And no_device = True Then
+                                            rs.Close()
                                             Call calculate_path()
                                             Exit Sub
                                         End If
@@ -381,7 +383,11 @@ Partial Public Class JunosExSim
                                                 curr_ip = curr_ip - 1
                                                 For j = 0 To UBound(path)
                                                     If path(j) = delete_ip Then
-                                                        ReDim Preserve path(j - 1)
+                                                        If j = 0 Then
+                                                            ReDim path(0)
+                                                        Else
+                                                            ReDim Preserve path(j - 1)
+                                                        End If
                                                         Exit For
                                                     End If
                                                 Next
@@ -395,7 +401,11 @@ Partial Public Class JunosExSim
                                     If cr_la <> "UA" And cr_la <> "" And cr_la <> "NA" Then
                                         curr_ip = curr_ip - 1
                                         Dim pathcount2 As Integer = UBound(path) - 1
-                                        ReDim Preserve path(pathcount2)
+                                        If pathcount2 < 0 Then
+                                            ReDim path(0)
+                                        Else
+                                            ReDim Preserve path(pathcount2)
+                                        End If
                                     End If
                                 End If
                             End While
