@@ -36,6 +36,7 @@ Partial Public Class JunosExSim
                     End If
                 Next
 
+                out_int_ip = "" : out_int_name = "" : next_dev = "" : in_int_name = "" : x_in = ""
                 If Not otherip_dev Then
                     used_ip(used_length) = ips : path(i) = ips
                     Dim command = New OleDbCommand("SELECT dev_names.dev_name,interface_details_pmt.interface_ip," _
@@ -97,7 +98,9 @@ Partial Public Class JunosExSim
                 ' by default.
                 If sproto = "o" Then
                     passiveipcheck_condfor_pingsuccess = False
-                    passiveipcheck_condfor_pingsuccess = ospf_cond_check(ips, out_int_ip, in_int_name, x_in)
+                    If (out_int_ip <> "UA") And (out_int_ip <> "") And (out_int_ip <> "NA") Then
+                        passiveipcheck_condfor_pingsuccess = ospf_cond_check(ips, out_int_ip, in_int_name, x_in)
+                    End If
                 End If
 
                 If (out_int_ip <> "UA") And (out_int_ip <> "") And (out_int_ip <> "NA") And (checklooporipaddress = False) _
