@@ -104,15 +104,15 @@ Partial Public Class JunosExSim
                         root_command_typed = cmd_typed_split(UBound(cmd_typed_split))
                     End If
                 End If
-                If Not InStr(current_line, " to") = 0 Then
-                    cmd_typed_split = Split(current_line, "to")
-                    ToIP = cmd_typed_split(0)
+                If cmd_typed_split(0) = "rename" And Not InStr(current_line & " ", " to ") = 0 Then
+                    Ips = Split(current_line & " ", " to ")
+                    ToIP = Ips(0)
+                    FromIP = Ips(1)
                     ToIP = Trim(ToIP)
                     Ips = Split(ToIP, " ")
-                    FromIP = cmd_typed_split(1)
                     FromIP = Trim(FromIP)
                     fromips = Split(FromIP, " ")
-                    If UBound(fromips) >= 0 Then
+                    If Not FromIP = "" Then
 
                         ' Keeps all but the last two words left of "to" and puts them in front of
                         ' the text after it. For example, "rename a b c to d" becomes "rename a
@@ -150,9 +150,9 @@ Partial Public Class JunosExSim
                             mode = "cm"
                         ElseIf cmd_typed_split(0) = "run" Then
                             mode = "om"
-                            ' Removes every "run", ignoring case, so the rest is completed as an
+                            ' Removes the first "run", ignoring case, so the rest is completed as an
                             ' operational command.
-                            current_line = Replace(current_line, "run", "", 1, -1, CompareMethod.Text)
+                            current_line = Replace(current_line, "run", "", 1, 1, CompareMethod.Text)
                             current_line = LTrim(current_line)
                             Call help_CmdComplete(current_line, full_cmd_entered)
                             mode = "cm"
@@ -172,7 +172,7 @@ Partial Public Class JunosExSim
                             mode = "cm"
                         ElseIf cmd_typed_split(0) = "run" Then
                             mode = "om"
-                            current_line = Replace(current_line, "run", "", 1, -1, CompareMethod.Text)
+                            current_line = Replace(current_line, "run", "", 1, 1, CompareMethod.Text)
                             current_line = LTrim(current_line)
                             Call help_CmdComplete(current_line, full_cmd_entered)
                             mode = "cm"
