@@ -80,12 +80,12 @@ Partial Public Class JunosExSim
                     originalcmd = Cmdsplit(0) + " " + originalcmd
                 End If
             End If
-            If InStr(originalcmd, " to") <> 0 Then
-                Cmdsplit = Split(originalcmd, "to")
-                strbeforeto = Cmdsplit(0)
+            If InStr(originalcmd & " ", " to ") <> 0 Then
+                Dim tosplit() As String = Split(originalcmd & " ", " to ")
+                strbeforeto = tosplit(0)
                 strbeforeto = Trim(strbeforeto)
                 originalcmdsplit = Split(strbeforeto, " ")
-                strafterto = Cmdsplit(1)
+                strafterto = tosplit(1)
                 strafterto = Trim(strafterto)
                 ConsoleCmdSplit = Split(strafterto, " ")
                 ' When one word follows "to", that word is checked with the words before "to"
@@ -147,7 +147,9 @@ Partial Public Class JunosExSim
                 dbcmd = dacmdsplit(UBound(dacmdsplit))
                 ' The completion is the whole word, so only its tail is appended: typing "inter"
                 ' with completion "interfaces" appends "faces".
-                strcmdstatus = Microsoft.VisualBasic.Right(strcmdstatus, Microsoft.VisualBasic.Len(strcmdstatus) - Microsoft.VisualBasic.Len(dbcmd))
+                If Len(dbcmd) <= Len(strcmdstatus) Then
+                    strcmdstatus = Microsoft.VisualBasic.Right(strcmdstatus, Microsoft.VisualBasic.Len(strcmdstatus) - Microsoft.VisualBasic.Len(dbcmd))
+                End If
                 txtconsole.SelectionStart = 0
                 txtconsole.SelectionLength = Microsoft.VisualBasic.Len(txtconsole.Text)
                 ' Replacing the whole text with itself plus the suffix leaves the caret at the end
@@ -279,14 +281,15 @@ Partial Public Class JunosExSim
             store_policystatement_tofile()
         ElseIf commands(4) = "neighbor" Then
             add_group_name(commands(3), commands(5))
-        ElseIf commands(2) = "area" And commands(4) = "interface" Then
-            insert_area_number(commands(3))
-            insert_ospf_interfaces(commands(3), commands(5))
-            proctostore_ospfdettofile()
         ElseIf commands(2) = "area" And commands(4) = "interface" And commands(6) = "neighbor" Then
             insert_area_number(commands(3))
             insert_ospf_interfaces(commands(3), commands(5))
             insert_ospf_neighbors(commands(3), commands(5), commands(7))
+            proctostore_ospfdettofile()
+        ElseIf commands(2) = "area" And commands(4) = "interface" Then
+            insert_area_number(commands(3))
+            insert_ospf_interfaces(commands(3), commands(5))
+            proctostore_ospfdettofile()
         ElseIf commands(2) = "area" And commands(4) = "stub" Then
             insert_area_number(commands(3))
             If commands(5) = "no-summaries" Then
