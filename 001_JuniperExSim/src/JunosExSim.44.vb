@@ -292,6 +292,8 @@ Partial Public Class JunosExSim
                         ' No root neighbour matched, so the link leads to a switch two hops from
                         ' the root, and that switch's own links are read next.
                         If flag_match = False Then
+                            ReDim tmtmparr(0)
+                            ReDim smacaddr_arr(0)
                             'gets the device number
                             next_dnum = functofnddevid(reader.Item(1))
                             cmd = New OleDb.OleDbCommand("select interface_name,next_dev,next_interface_name from interface_details_pmt where dev_num=" & next_dnum & " and next_dev<>'UA' order by next_dev", con)
@@ -395,6 +397,7 @@ Partial Public Class JunosExSim
                     End If
 
                 End While
+                reader.Close()
             Next
         End If
     End Sub
