@@ -101,6 +101,8 @@ Partial Public Class JunosExSim
                             cmd = New OleDbCommand("select interface_name,next_dev,next_interface_name from interface_details_pmt where dev_num=" & nextdevid & " and next_dev<>'UA' order by next_dev", con)
                             rd1 = cmd.ExecuteReader
 
+                            ReDim macdetails(0)
+                            ReDim devmacdetails(0)
                             Do While rd1.Read
                                 For k = 0 To UBound(next_switch) - 1
                                     If rd1(1) = next_switch(k) Then
@@ -109,14 +111,14 @@ Partial Public Class JunosExSim
                                         rd2 = cmd.ExecuteReader
                                         If rd2.HasRows Then
                                             rd2.Read()
-                                            ' macdetails and devmacdetails are declared once per
-                                            ' call, so they keep growing across every j and every
-                                            ' rd row. The minimum below is taken over all values
-                                            ' gathered so far.
+                                            ' macdetails and devmacdetails are reset for each far
+                                            ' device, so the minimum below is taken over that
+                                            ' device's neighbours only.
                                             macdetails(UBound(macdetails)) = func_tofindpriority(rd1(1), vlannum)
                                             ReDim Preserve macdetails(UBound(macdetails) + 1)
                                             devmacdetails(UBound(devmacdetails)) = functofndmacadd(rd1(1))
                                             ReDim Preserve devmacdetails(UBound(devmacdetails) + 1)
+                                            rd2.Close()
                                             Exit For
                                         End If
                                         rd2.Close()
@@ -173,8 +175,8 @@ Partial Public Class JunosExSim
                                         End If
                                         rd2.Close()
                                     End If
-                                    rd1.Close()
                                 End If
+                                rd1.Close()
 
                             Else
                                 'find the root switch name with root bid.
