@@ -84,6 +84,7 @@ Partial Public Class JunosExSim
             tel_from_dev_name_num = dr1(0)
             tel_from_dev_name = dr1(1)
         End If
+        dr1.Close()
         ' This logs the login with the previous device's system name, the 24-hour time only (for
         ' example 14:05:09, with no date), the source interface address and the target's dev_num.
         ' dev_num is 0 when the host was not found.
