@@ -36,8 +36,7 @@ Partial Public Class JunosExSim
         rdr.Close()
     End Sub
     ''' <summary>
-    ''' Rebuilds config_stmt.txt from the first static route of the current device only. Any later
-    ''' rows for that device are ignored.
+    ''' Rebuilds config_stmt.txt from the static routes of the current device.
     ''' </summary>
     Private Sub save_staticroutedettofile()
         Dim stx As String = ""
@@ -52,15 +51,19 @@ Partial Public Class JunosExSim
         cmd = New OleDbCommand("select * from static_routes_temp where dev_num=" & d, con)
         rdr = cmd.ExecuteReader
         If rdr.HasRows Then
-            rdr.Read()
-            dest = rdr(0)
-            mask = rdr(1)
-            nxhop = rdr(2)
-            stx = "static{" & vbCrLf & Space(15) & "route " & dest & "/" & mask & " next-hop " & nxhop & vbCrLf & Space(10) & "}"
+            stx = "static{"
+            While rdr.Read()
+                dest = rdr(0)
+                mask = rdr(1)
+                nxhop = rdr(2)
+                stx = stx & vbCrLf & Space(15) & "route " & dest & "/" & mask & " next-hop " & nxhop
+            End While
+            stx = stx & vbCrLf & Space(10) & "}"
         Else
             ' With no route, the routing-options block is still written, with an empty body.
             stx = ""
         End If
+        rdr.Close()
         abc = "     routing-options{" & vbCrLf & Space(10) & stx & vbCrLf & Space(5) & "}"
 
 
