@@ -15,7 +15,7 @@ Partial Public Class JunosExSim
         Dim dbq_cmd_low_level As OleDb.OleDbCommand
         Dim datareaderq_cmd_low_level As OleDb.OleDbDataReader
 
-        dbq_cmd_low_level = New OleDb.OleDbCommand()
+        dbq_cmd_low_level = New OleDb.OleDbCommand("SELECT * From commands6 WHERE commands6.command like '" & cmd_elements & "' and ref in(SELECT commands5.cmd_index From commands5 WHERE commands5.cmd_index like '" & cmdindex(5) & "'  and ref in(SELECT commands4.cmd_index From commands4 WHERE commands4.cmd_index like '" & cmdindex(4) & "' and ref in(SELECT commands3.cmd_index From commands3 WHERE commands3.cmd_index  like '" & cmdindex(3) & "' and ref in(SELECT commands2.cmd_index  From commands2 WHERE commands2.cmd_index like '" & cmdindex(2) & "' and ref in(select commands1.cmd_index from commands1 where commands1.cmd_index like '" & cmdindex(1) & "'))))) ", modsim.con)
         datareaderq_cmd_low_level = dbq_cmd_low_level.ExecuteReader
 
         While datareaderq_cmd_low_level.Read
