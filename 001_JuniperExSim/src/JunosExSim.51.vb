@@ -31,6 +31,7 @@ Partial Public Class JunosExSim
             obj = New OleDb.OleDbCommand("select * from then_actions_temp where dev_num=" & dev_num & " and policy_name=?", con)
             obj.Parameters.AddWithValue("?", reader.Item(1))
             reader1 = obj.ExecuteReader()
+            strtofile_thenact = ""
             If reader1.HasRows Then
                 reader1.Read()
                 strtofile_thenact = Space(20) & "then{" & vbCrLf & Space(25) & reader1.Item(3) & vbCrLf & Space(20) & "}"
@@ -118,7 +119,7 @@ Partial Public Class JunosExSim
                 If UBound(cmnds) > 1 Then
                     ' Drops the leading word, so "top edit protocols stp" is checked as "edit
                     ' protocols stp". cmnds(2) is read only when there are at least three words.
-                    If cmnds(1) = "edit" Or cmnds(2) = "set" Then
+                    If cmnds(1) = "edit" Or cmnds(1) = "set" Then
                         cmd_typed = cmnds(1)
                         For i = 2 To UBound(cmnds)
                             cmd_typed = cmd_typed & " " & cmnds(i)
