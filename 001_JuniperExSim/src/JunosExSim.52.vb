@@ -26,11 +26,12 @@ Partial Public Class JunosExSim
         ' IndexOutOfRangeException is raised. In this branch index 1 holds the interface name and
         ' index 8 the VLAN name.
         If commands(6) = "vlan" And commands(8) <> "" Then
-            ' The existence check matches int_name on any device, but the update below is limited
-            ' to dev_ref = i. An interface name already stored for another device therefore takes
-            ' the update branch, and no row is inserted for this device.
-            cmd1 = New OleDbCommand("select * from vlan_interfacedet_temp where int_name=?", con)
+            ' The existence check and the update below are both limited to dev_ref = i. An
+            ' interface name stored only for another device therefore takes the insert branch,
+            ' and a row is inserted for this device.
+            cmd1 = New OleDbCommand("select * from vlan_interfacedet_temp where int_name=? and dev_ref=?", con)
             cmd1.Parameters.AddWithValue("@int_name", commands(1))
+            cmd1.Parameters.AddWithValue("@dev_ref", i)
             dr1 = cmd1.ExecuteReader()
             If Not dr1.HasRows Then
                 dr1.Read()
