@@ -327,6 +327,7 @@ Partial Public Class JunosExSim
             ' method.
             If commands(4) <> "" Then
                 cmd_status = "Configure local autonomous system (AS) number of the router"
+                cmdr.Close()
                 Exit Sub
             End If
 
@@ -398,7 +399,7 @@ Partial Public Class JunosExSim
             If pathexit = all_paths(i) Then
                 i = i + 1
                 For j = 1 To UBound(temp_path)
-                    If temp_path(j) = all_paths(i) Then
+                    If i <= UBound(all_paths) AndAlso temp_path(j) = all_paths(i) Then
                         path_exists = True
                         i = i + 1
                     Else
