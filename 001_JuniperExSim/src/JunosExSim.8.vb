@@ -135,6 +135,7 @@ myexit:
        Dim cmds As String
        Dim newcmd As Boolean
        Dim i, j, config_keyword_index As Integer
+       Dim row_nextlevel, row_leaf, row_samehier, row_index As Object
 
        Initial = Replace(cmd_typed_split(8), "'", "''") & "%"
        rowCount = 0
@@ -176,6 +177,11 @@ myexit:
                cmd_smae_hier(7) = dr.Item("nextcmd_same_hierarchy")
                blnLeafStmt(7) = dr.Item("leaf_stmt")
                cmdindex(8) = dr.Item("cmd_index")
+               row_nextlevel = dr.Item("nextlevel")
+               row_leaf = dr.Item("leaf_stmt")
+               row_samehier = dr.Item("nextcmd_same_hierarchy")
+               row_index = dr.Item("cmd_index")
+               dr.Close()
                ChkForHieriarchy(cmd_smae_hier(7), blnLeafStmt(7), 7)
                ' Cleared so values from an earlier command cannot leak into find_rout_vbles or
                ' the configuration update.
@@ -203,15 +209,15 @@ myexit:
                End If
                ' UBound > 8 means at least ten words were typed, so word 9 is still left to
                ' match.
-               If (dr.Item("nextlevel") = True And UBound(cmd_typed_split) > 8) Then
-                   cmdindex(8) = dr.Item("cmd_index")
-                   leaf_stmt = dr.Item("leaf_stmt")
+               If (row_nextlevel = True And UBound(cmd_typed_split) > 8) Then
+                   cmdindex(8) = row_index
+                   leaf_stmt = row_leaf
                    check_commandinninethlevel(leaf_stmt)
-               ElseIf (dr.Item("nextlevel") = False And UBound(cmd_typed_split) >= 9) Then
+               ElseIf (row_nextlevel = False And UBound(cmd_typed_split) >= 9) Then
                    ' The keyword has no children, yet more words follow it.
                    cmd_status = "Command Not Found"
-               ElseIf dr.Item("nextlevel") = False And UBound(cmd_typed_split) = 8 Then
-                   If cmd_typed_split(0) = "edit" And dr.Item("leaf_stmt") = True Then
+               ElseIf row_nextlevel = False And UBound(cmd_typed_split) = 8 Then
+                   If cmd_typed_split(0) = "edit" And row_leaf = True Then
                        cmd_status = "Synatx error,cannot move to that hiererchy"
                    Else
                        cmd_status = ""
@@ -239,13 +245,13 @@ myexit:
 
 
 
-               ElseIf (dr.Item("nextlevel") = True And UBound(cmd_typed_split) <= 8) Then
+               ElseIf (row_nextlevel = True And UBound(cmd_typed_split) <= 8) Then
                    ' The keyword needs a child but the input ends here. Whether it is really
                    ' incomplete is settled by the end-of-command check using the leaf and
                    ' same-hierarchy flags.
                    cmd_status = "Incomplete Command"
-                   leaf_stmt = dr.Item("leaf_stmt")
-                   newcmd = dr.Item("nextcmd_same_hierarchy")
+                   leaf_stmt = row_leaf
+                   newcmd = row_samehier
                    checkfor_endcommandin_ninethlevel(leaf_stmt, newcmd)
                End If
            End If
@@ -267,6 +273,7 @@ myexit:
        Dim cmds As String
        Dim newcmd As Boolean
        Dim i, j, config_keyword_index As Integer
+       Dim row_nextlevel, row_leaf, row_samehier, row_index As Object
        Initial = Replace(cmd_typed_split(5), "'", "''") & "%"
        rowCount = 0
        cmd_status = "Command Not Found"
@@ -301,6 +308,11 @@ myexit:
                cmd_smae_hier(4) = dr.Item("nextcmd_same_hierarchy")
                blnLeafStmt(4) = dr.Item("leaf_stmt")
                cmdindex(5) = dr.Item("cmd_index")
+               row_nextlevel = dr.Item("nextlevel")
+               row_leaf = dr.Item("leaf_stmt")
+               row_samehier = dr.Item("nextcmd_same_hierarchy")
+               row_index = dr.Item("cmd_index")
+               dr.Close()
                ChkForHieriarchy(cmd_smae_hier(4), blnLeafStmt(4), 4)
                For i = 0 To UBound(routvbles)
                    routvbles(i) = ""
@@ -324,14 +336,14 @@ myexit:
                End If
 
                ' UBound > 5 means a sixth-level word follows.
-               If (dr.Item("nextlevel") = True And UBound(cmd_typed_split) > 5) Then
-                   cmdindex(5) = dr.Item("cmd_index")
-                   leaf_stmt = dr.Item("leaf_stmt")
+               If (row_nextlevel = True And UBound(cmd_typed_split) > 5) Then
+                   cmdindex(5) = row_index
+                   leaf_stmt = row_leaf
                    check_commandinsixthlevel(leaf_stmt)
-               ElseIf (dr.Item("nextlevel") = False And UBound(cmd_typed_split) >= 6) Then
+               ElseIf (row_nextlevel = False And UBound(cmd_typed_split) >= 6) Then
                    cmd_status = "Command Not Found"
-               ElseIf dr.Item("nextlevel") = False And UBound(cmd_typed_split) = 5 Then
-                   If cmd_typed_split(0) = "edit" And dr.Item("leaf_stmt") = True Then
+               ElseIf row_nextlevel = False And UBound(cmd_typed_split) = 5 Then
+                   If cmd_typed_split(0) = "edit" And row_leaf = True Then
                        cmd_status = "Synatx error,cannot move to that hiererchy"
                    Else
                        cmd_status = ""
@@ -355,10 +367,10 @@ myexit:
                            config_modify(routvbles, cmds, cmd_typed_split(5))
                        End If
                    End If
-               ElseIf (dr.Item("nextlevel") = True And UBound(cmd_typed_split) = 5) Then
+               ElseIf (row_nextlevel = True And UBound(cmd_typed_split) = 5) Then
                    cmd_status = "Incomplete Command"
-                   leaf_stmt = dr.Item("leaf_stmt")
-                   newcmd = dr.Item("nextcmd_same_hierarchy")
+                   leaf_stmt = row_leaf
+                   newcmd = row_samehier
                    checkfor_endcommandin_sixthlevel(leaf_stmt, newcmd)
                End If
            End If
