@@ -68,6 +68,7 @@ Partial Public Class JunosExSim
             If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                 If config_rename_check(routvbles, currentdevice, cmd_typed_split(1)) = False Then
                     statementpathcheck = False
+                    readers1.Close()
                     Exit Function
                 End If
             Else
@@ -103,6 +104,7 @@ Partial Public Class JunosExSim
                     If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                         If config_rename_check(routvbles, currentdevice, cmd_typed_split(1)) = False Then
                             statementpathcheck = False
+                            readers1.Close()
                             Exit Function
                         End If
                     Else
@@ -126,6 +128,8 @@ Partial Public Class JunosExSim
                     If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                         If config_rename_check(routvbles, currentdevice, "") = False Then
                             statementpathcheck = False
+                            readers2.Close()
+                            readers1.Close()
                             Exit Function
                         End If
                     Else
@@ -210,6 +214,7 @@ Partial Public Class JunosExSim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, currentdevice, cmd_typed_split(4)) = False Then
                         statementpathcheck = False
+                        readers1.Close()
                         Exit Sub
                     End If
                 Else
@@ -259,6 +264,7 @@ Partial Public Class JunosExSim
                     rowsfound = readers1("nextcmd_same_hierarchy")
                     checkfor_endcommandin_fifthlevel(leaf_stmt, rowsfound)
                 End If
+                readers1.Close()
             End If
         Else
             cmd_status = "Synatx error,cannot move to that hiererchy"
@@ -321,6 +327,7 @@ Partial Public Class JunosExSim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, currentdevice, cmd_typed_split(9)) = False Then
                         statementpathcheck = False
+                        readers1.Close()
                         Exit Sub
                     End If
                 Else
@@ -371,6 +378,7 @@ Partial Public Class JunosExSim
                     checkfor_endcommandin_tenthlevel(leaf_stmt, rowsfound)
 
                 End If
+                readers1.Close()
 
             End If
         Else
