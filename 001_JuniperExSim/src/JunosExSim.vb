@@ -351,6 +351,7 @@ Partial Public Class JunosExSim
             brcknum = 0
             strcrit = "Begin " & user_System_devices_map(cnt, 0)
             FileOpen(file_no, gstrpath & "\jconfig_pmt.jcf", OpenMode.Input)
+            Try
             Do While Not EOF(file_no)
                 str_response = LineInput(file_no)
                 If str_response = strcrit Then
@@ -379,7 +380,7 @@ Partial Public Class JunosExSim
                                         ' Lines in the system section other than Begin and End are
                                         ' read as "key = value".
                                         If InStr(str_response, "Begin") = 0 And InStr(str_response, "End") = 0 Then
-                                            strline = Split(str_response, "=")
+                                            strline = Split(str_response & "=", "=")
                                             strline(0) = Trim(strline(0))
                                             strline(1) = Trim(strline(1))
                                             If strline(0) = "hostname" Then
@@ -412,7 +413,9 @@ Partial Public Class JunosExSim
                     Loop
                 End If
             Loop
-            FileClose(file_no)
+            Finally
+                FileClose(file_no)
+            End Try
         Next
     End Sub
 
@@ -592,7 +595,7 @@ Partial Public Class JunosExSim
         ' table.
         int_groupnum = int_groupnum + 1
         strPolicy = Replace(strPolicy, "[", "")
-        strPolicy = Replace(strPolicy, "[", "")
+        strPolicy = Replace(strPolicy, "]", "")
         ' Policies are separated by the literal token "SPACE". The added token lets the loop skip
         ' the last, empty split element. For "p1SPACEp2" with a max index of 7, the split gives
         ' {"p1","p2",""} and inserts p1 as 8 and p2 as 9. An empty strPolicy still inserts one row
