@@ -74,6 +74,7 @@ Partial Public Class JunosExSim
         cmd_status = ""
         filename = gstrpath & "\jconfig_pmt.jcf"
         FileOpen(filenum, filename, OpenMode.Input)
+        Try
         While Not EOF(filenum)
             par_data = LineInput(filenum)
             If par_data = "Begin " & system_device Then
@@ -142,7 +143,9 @@ Partial Public Class JunosExSim
                 End While
             End If
         End While
-        FileClose(filenum)
+        Finally
+            FileClose(filenum)
+        End Try
         Return cmd_status
     End Function
     Private Function functoret_show_ospfinterface() As String
@@ -176,6 +179,7 @@ Partial Public Class JunosExSim
         While myreader3.Read()
             Dim source_int_name As String = myreader3.Item(0)
             Dim source_int_ip As String = myreader3.Item(1)
+            sourceip = ""
             cmd = New OleDbCommand("SELECT interface_protocol,dev_num FROM interface_details_pmt where interface_protocol = 'o' and interface_ip = ? ", con)
             cmd.Parameters.AddWithValue("@interface_ip", source_int_ip)
             myreader1 = cmd.ExecuteReader()
