@@ -5,6 +5,7 @@ Public Class frmnetdgm
     Dim blncloseclk As Boolean = False
     Dim blnselcloseclk As Boolean = False
     Dim strnetdes As String
+    Dim curhand As Cursor
     Private Sub CboDevicelist_DropDownClosed(sender As Object, e As EventArgs) Handles CboDevicelist.DropDownClosed
         Dim cmd1 As OleDbCommand
         Dim strselection As String
@@ -194,8 +195,8 @@ Public Class frmnetdgm
 
         strfilepath = strjfilepath 'This file path is updated whenever show command is clicked and getting executed
         If File.Exists(strfilepath) Then
-            Dim fs As FileStream = New FileStream(strfilepath, FileMode.Open, FileAccess.Read)
-            Dim sw As StreamReader = New StreamReader(fs)
+            Using fs As FileStream = New FileStream(strfilepath, FileMode.Open, FileAccess.Read)
+            Using sw As StreamReader = New StreamReader(fs)
             'Find the start of netdgm configuration lines
             While sw.Peek <> -1      'Find the starting address in the file
                 strLine = sw.ReadLine
@@ -216,6 +217,7 @@ Public Class frmnetdgm
                 strarray(intctr) = rs1.GetFieldType(intctr).ToString
             Next
             str_netd_colname = Strings.Left(str_netd_colname, Len(str_netd_colname) - 1)
+            rs1.Close()
 
             'Delete the records in the table
             lngctr = 0
@@ -243,6 +245,8 @@ Public Class frmnetdgm
                 End If
             End While
             sw.Close()
+            End Using
+            End Using
         End If
     End Sub
     Private Sub picnetdgm_MouseDown(sender As Object, e As MouseEventArgs) Handles picnetdgm.MouseDown
@@ -289,8 +293,12 @@ Public Class frmnetdgm
             Dim sngheight As Single = CType(rs1("CtlHeight"), Single)
             Dim sngwidth As Single = CType(rs1("CtlWidth"), Single)
             If (MousePointX >= sngleft) And (MousePointX <= (sngleft + sngwidth)) And (MousePointY >= sngtop) And (MousePointY <= (sngtop + sngheight)) Then
-                Dim myStream As New MemoryStream(My.Resources.Hand)
-                Me.picnetdgm.Cursor = New Cursor(myStream)
+                If curhand Is Nothing Then
+                    Using myStream As New MemoryStream(My.Resources.Hand)
+                        curhand = New Cursor(myStream)
+                    End Using
+                End If
+                Me.picnetdgm.Cursor = curhand
                 Exit While
             Else
                 Me.picnetdgm.Cursor = Cursors.Default
