@@ -44,12 +44,12 @@ Partial Public Class JunosExSim
             ' Only addresses with exactly four dot-separated parts take part in the comparison.
             ' Others are skipped.
             If UBound(ip_split) = 3 And UBound(df_ip_split) = 3 Then
-                ip_conct = ip_split(0)
+                ip_conct = Microsoft.VisualBasic.Right("00" & ip_split(0), 3)
                 Dim h As Integer
-                Dim df_ip_conct As String = df_ip_split(0)
+                Dim df_ip_conct As String = Microsoft.VisualBasic.Right("00" & df_ip_split(0), 3)
                 For h = 1 To 3
-                    ip_conct = ip_conct & ip_split(h)
-                    df_ip_conct = df_ip_conct & df_ip_split(h)
+                    ip_conct = ip_conct & Microsoft.VisualBasic.Right("00" & ip_split(h), 3)
+                    df_ip_conct = df_ip_conct & Microsoft.VisualBasic.Right("00" & df_ip_split(h), 3)
                 Next
                 If ip_conct < df_ip_conct Then
                     host_ip_address = dataread_search("interface_ip")
@@ -189,20 +189,21 @@ Partial Public Class JunosExSim
         data_bgp1 = cmd_bgp.ExecuteReader()
         While data_bgp1.Read()
             r_string = r_string & vbCrLf & Space(15) & "group " & data_bgp1(0) & "{" & vbCrLf & Space(20) & "type " & data_bgp1(1)
-            ' This query is not filtered by group, so every peer of the device is listed under
-            ' each group.
-            cmd_bgp = New OleDbCommand("select peer_address,peer_as from BGP_negdetails_temp where dev_num=" & dev_num, con)
+            ' This query is filtered by group, so each group lists only its own peers.
+            cmd_bgp = New OleDbCommand("select peer_address,peer_as from BGP_negdetails_temp where dev_num=" & dev_num & " and group_name=?", con)
+            cmd_bgp.Parameters.AddWithValue("@group_name", data_bgp1(0))
             Dim data_bgp2 As OleDbDataReader
             data_bgp2 = cmd_bgp.ExecuteReader()
-            ' temp has no initializer, so in VB it keeps the previous group's last peer_as. A
+            ' temp starts at 0 for each group and holds the group-level peer_as. A
             ' peer_as of 0 is treated as "no previous peer".
-            Dim temp As Long
+            Dim temp As Long = 0
             While data_bgp2.Read()
-                ' Consecutive peers with the same AS share one group-level peer-as. For example,
+                ' Peers with the same AS as the group's first peer share one group-level peer-as. For example,
                 ' AS 100, 100, 200 gives "peer-as 100", "neighbor A", "neighbor B", then "neighbor
                 ' C { peer-as 200 }".
                 If temp = 0 Then
                     r_string = r_string & vbCrLf & Space(20) & "peer-as " & data_bgp2(1) & vbCrLf & Space(20) & "neighbor " & data_bgp2(0)
+                    temp = data_bgp2(1)
                 ElseIf temp <> 0 Then
                     If data_bgp2(1) = temp Then
                         r_string = r_string & vbCrLf & Space(20) & "neighbor " & data_bgp2(0)
@@ -210,12 +211,12 @@ Partial Public Class JunosExSim
                         r_string = r_string & vbCrLf & Space(20) & "neighbor " & data_bgp2(0) & " {" & vbCrLf & Space(25) & "peer-as " & data_bgp2(1) & vbCrLf & Space(20) & "}"
                     End If
                 End If
-                temp = data_bgp2(1)
             End While
             data_bgp2.Close()
             r_string = r_string & vbCrLf & Space(15) & "}"
         End While
         data_bgp1.Close()
+        r_string = r_string & vbCrLf & Space(10) & "}"
         r_string = r_string & vbCrLf & Space(5) & "}"
         FileOpen(ser_hlpos, gstrpath & "\" & "config_stmt.txt", OpenMode.Output)
         PrintLine(ser_hlpos, r_string)
@@ -358,9 +359,9 @@ Partial Public Class JunosExSim
                 Next
                 PrintLine(if1, "[EOR]")
             Loop
-            data_save.Close()
             strjfilepath = ""
         End If
+        data_save.Close()
     End Sub
     Private Sub save_devnames_tofile(ByVal if1 As Integer)
 
