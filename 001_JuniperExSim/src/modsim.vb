@@ -64,6 +64,7 @@ Module modsim
             con.Open()
 
         Catch ex As System.Exception
+            Throw
         End Try
     End Sub
 
@@ -171,6 +172,7 @@ Module modsim
         ReDim varExTypes(0)
 
         FileOpen(intFileNum, strFileName, OpenMode.Input)
+        Try
         Do While Not EOF(intFileNum)
             srval = LineInput(intFileNum)
             ' Everything from "<description>" to "<netpath>" or "<dev_coordinates>" is appended to
@@ -252,9 +254,11 @@ Module modsim
             End If
 
         Loop
+        Finally
         Dim fh(0) As Integer
         fh(0) = intFileNum
         FileClose(fh)
+        End Try
         ' Each working table is deleted before it is refilled from its _pmt copy, so it mirrors
         ' the loaded data without duplicates.
         cmdExecSql = New OleDbCommand("delete * from static_routes_temp ", con)
@@ -396,6 +400,7 @@ Module modsim
         Else
             gblnopenexp = True
         End If
+        rdr_devcor.Close()
     End Sub
 
     ''' <summary>
@@ -415,6 +420,7 @@ Module modsim
         rdr_dname = fq.ExecuteReader
 
         Do While rdr_dname.Read()
+            devcat = 0
             devname = CStr(rdr_dname(1))
             cmd_stg = CStr(rdr_dname(2))
             If cmd_stg = "J2320" Or cmd_stg = "J2350" Or cmd_stg = "J4350" _
