@@ -23,6 +23,7 @@ Public Class frmITE
     Private lblExamArr1() As Label
     Private buttonDwnld() As Button
     Private NumOfAvlExams As Integer = 0
+    Private ShellStartFailed As Boolean = False
     Private DwLinkForITE As String = ""
     Public SLink As String = ""
     Public dynamicTable As New TableLayoutPanel
@@ -361,7 +362,7 @@ Public Class frmITE
 
     End Sub
     Public Sub ShellandWait(ByVal ProcessPath As String)
-
+        ShellStartFailed = False
         Try
             Dim myProcess As Process = New Process
             myProcess.StartInfo.FileName = ProcessPath
@@ -371,6 +372,7 @@ Public Class frmITE
             myProcess.WaitForExit()
             myProcess.Close()
         Catch exception As Exception
+            ShellStartFailed = True
             MessageBox.Show("Could not start process ", "Error")
         End Try
     End Sub
@@ -497,7 +499,7 @@ Public Class frmITE
         If MsgBox("Do you want to uninstall this exam from your computer?", MsgBoxStyle.YesNo, "Uninstall Exam") = MsgBoxResult.Yes Then
             Me.Hide()
             ShellandWait(filename)
-            updateDB1(ExamNum)
+            If Not ShellStartFailed Then updateDB1(ExamNum)
 
         End If
         Me.Show()
@@ -577,7 +579,7 @@ Public Class frmITE
         Dim strArrCurver() As String = Split(Trim(CurrVer), ".")
         Curchecker = Trim(strArrLatestver(0)) & Trim(strArrLatestver(1)) & Trim(strArrLatestver(2)) & Trim("0")
         Latestchecker = Trim(strArrCurver(0)) & Trim(strArrCurver(1)) & Trim(strArrCurver(2)) & Trim(strArrCurver(3))
-        If Curchecker > Latestchecker Then
+        If New Version(CInt(Trim(strArrLatestver(0))), CInt(Trim(strArrLatestver(1))), CInt(Trim(strArrLatestver(2))), 0) > New Version(CInt(Trim(strArrCurver(0))), CInt(Trim(strArrCurver(1))), CInt(Trim(strArrCurver(2))), CInt(Trim(strArrCurver(3)))) Then
             MsgBox("Updates available", MsgBoxStyle.OkOnly, "Updates Available")
 
         Else
@@ -687,6 +689,7 @@ Public Class frmITE
                     NumOfAvlExams = NumOfAvlExams + 1
                 End If
             End While
+            myReader2.Close()
 
             i = i + 1
         Next
@@ -840,6 +843,7 @@ Public Class frmITE
                     While myReader1.Read()
                         grp = Trim(myReader1.Item(0))
                     End While
+                    myReader1.Close()
                 End If
 
                 Rep = Rep + 1
@@ -873,6 +877,7 @@ Public Class frmITE
         While myReader.Read()
             myIntelCore2.Add(myReader.Item(0))
         End While
+        myReader.Close()
         Dim myRWCount As Integer = 0
         CreateTable(NumOfExams + myIntelCore2.Count)
         For LineCount = 0 To myIntelCore2.Count - 1
@@ -906,6 +911,7 @@ Public Class frmITE
                     NumOfExams = NumOfExams + 1
                 End If
             End While
+            myReader1.Close()
             myRWCount = myRWCount + 1
         Next
         StartApp1()
@@ -1031,7 +1037,7 @@ Public Class frmITE
                 Dim strArrCurver() As String = Split(Trim(strCurrVer), ".")
                 strNewVer = Trim(strArrLatestver(0)) & Trim(strArrLatestver(1)) & Trim(strArrLatestver(2)) & Trim(strArrLatestver(3))
                 strLatestVer = Trim(strArrCurver(0)) & Trim(strArrCurver(1)) & Trim(strArrCurver(2)) & Trim(strArrCurver(3))
-                If strNewVer > strLatestVer Then
+                If New Version(CInt(Trim(strArrLatestver(0))), CInt(Trim(strArrLatestver(1))), CInt(Trim(strArrLatestver(2))), CInt(Trim(strArrLatestver(3)))) > New Version(CInt(Trim(strArrCurver(0))), CInt(Trim(strArrCurver(1))), CInt(Trim(strArrCurver(2))), CInt(Trim(strArrCurver(3)))) Then
                     Label1.Visible = True
                     DwLinkForITE = Trim(vUrl)
                 End If
@@ -1158,7 +1164,7 @@ Public Class frmITE
             LinkLabel(NumOfAvlExams).Enabled = False
         End If
 
-        dynamicTableTab2.Controls.Add(LinkLabel(NumOfAvlExams), 5, rownum)
+        dynamicTableTab2.Controls.Add(LinkLabel(NumOfAvlExams), 3, rownum)
         AddHandler LinkLabel(NumOfAvlExams).LinkClicked, AddressOf LinkLabel_HomeClicked
         Dim toolTip6 As New ToolTip
         toolTip6.UseFading = True
