@@ -439,14 +439,15 @@ Partial Public Class JunosExSim
             down_holdtime = holdreader(0)
             devip = holdreader(1)
         End If
+        holdreader.Close()
         ' With no matching row the number stays 0 and devip stays "", which is not "UA". When the
         ' number is 0 and devip is "UA", devname stays empty and a blank line is written.
         If down_holdtime <> 0 And devip = "UA" Then
             devname = "     " + "routing-options{" + vbNewLine + Space(10) + "autonomous-system " & down_holdtime & vbNewLine + Space(5) + "}"
         ElseIf down_holdtime <> 0 And devip <> "UA" Then
-            devname = "     " + "routing-options{" + vbNewLine + Space(10) + "autonomous-system " & down_holdtime & vbNewLine + Space(10) + "router-id" + devip + vbNewLine + Space(5) + "}"
+            devname = "     " + "routing-options{" + vbNewLine + Space(10) + "autonomous-system " & down_holdtime & vbNewLine + Space(10) + "router-id " + devip + vbNewLine + Space(5) + "}"
         ElseIf down_holdtime = 0 And devip <> "UA" Then
-            devname = "     " + "routing-options{" + vbNewLine + Space(10) + "router-id" + devip + vbNewLine + Space(5) + "}"
+            devname = "     " + "routing-options{" + vbNewLine + Space(10) + "router-id " + devip + vbNewLine + Space(5) + "}"
         End If
         FileOpen(iFile, gstrpath + "\config_stmt.txt", OpenMode.Output)
         PrintLine(iFile, devname)

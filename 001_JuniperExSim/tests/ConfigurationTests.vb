@@ -206,7 +206,8 @@ Public Class ConfigurationTests
         Using c = Open()
             c.Run("set routing-options static route 10.0.50.0/24 next-hop 10.0.12.2")
             ' The router id must be the device's highest address.
-            Assert.Contains("router-id10.0.13.1", c.Run("set routing-options router-id 10.0.13.1") & c.Run("show"))
+            c.Run("set routing-options router-id 10.0.13.1")
+            Assert.Contains("router-id 10.0.13.1", c.Run("show"))
             c.Run("set routing-options autonomous-system 65010")
             c.Run("commit")
             Assert.Matches("10\.0\.50\.0 +255\.255\.255\.0 +10\.0\.12\.2 +static", c.Run("run show routing-options static route"))
