@@ -56,7 +56,7 @@ Partial Public Class JunosExSim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If Not config_rename_check(routvbles, str, cmd_typed_split(3)) Then
                         statementpathcheck = False
-                        Exit Sub
+                        Exit Do
                     End If
                 Else
                     config_modify(routvbles, str, cmd_typed_split(3))
@@ -71,12 +71,12 @@ Partial Public Class JunosExSim
                     lead_stmt = rsid("leaf_stmt")
                     next_level_same_hierarchy = rsid("nextcmd_same_hierarchy")
                     checkfor_endcommandin_fourthlevel(lead_stmt, next_level_same_hierarchy)
-                    Exit Sub
+                    Exit Do
                 ElseIf rsid("nextlevel") = False And UBound(cmd_typed_split) >= 4 Then
-                    Exit Sub
+                    Exit Do
                 ElseIf rsid("nextlevel") = False And UBound(cmd_typed_split) = 3 Then
                     cmd_status = ""
-                    Exit Sub
+                    Exit Do
                 ElseIf rsid("nextlevel") = True And UBound(cmd_typed_split) > 3 Then
                     cmd_status = ""
                 End If
@@ -87,6 +87,7 @@ Partial Public Class JunosExSim
                 End If
             End If
         Loop
+        rsid.Close()
     End Sub
 
     ''' <summary>
@@ -106,7 +107,9 @@ Partial Public Class JunosExSim
 
         cmdfind = New OleDb.OleDbCommand(strsql, con)
         rsid = cmdfind.ExecuteReader
-        If rsid.HasRows Then
+        Dim blnEndFound As Boolean = rsid.HasRows
+        rsid.Close()
+        If blnEndFound Then
             cmd_status = ""
 
             For ind_str = 0 To UBound(routvbles)
@@ -155,7 +158,9 @@ Partial Public Class JunosExSim
 
         cmdfind = New OleDb.OleDbCommand(strsql, con)
         rsid = cmdfind.ExecuteReader
-        If rsid.HasRows Then
+        Dim blnEndFound As Boolean = rsid.HasRows
+        rsid.Close()
+        If blnEndFound Then
             cmd_status = ""
 
             For ind_str = 0 To UBound(routvbles)
@@ -205,7 +210,9 @@ Partial Public Class JunosExSim
 
         cmdfind = New OleDb.OleDbCommand(strsql, con)
         rsid = cmdfind.ExecuteReader
-        If rsid.HasRows Then
+        Dim blnEndFound As Boolean = rsid.HasRows
+        rsid.Close()
+        If blnEndFound Then
             cmd_status = ""
 
             For ind_str = 0 To UBound(routvbles)
@@ -253,7 +260,9 @@ Partial Public Class JunosExSim
 
         cmdfind = New OleDb.OleDbCommand(strsql, con)
         rsid = cmdfind.ExecuteReader
-        If rsid.HasRows Then
+        Dim blnEndFound As Boolean = rsid.HasRows
+        rsid.Close()
+        If blnEndFound Then
             cmd_status = ""
             For ind_str = 0 To UBound(routvbles)
                 routvbles(ind_str) = ""
@@ -301,7 +310,9 @@ Partial Public Class JunosExSim
 
         cmdfind = New OleDb.OleDbCommand(strsql, con)
         rsid = cmdfind.ExecuteReader
-        If rsid.HasRows Then
+        Dim blnEndFound As Boolean = rsid.HasRows
+        rsid.Close()
+        If blnEndFound Then
             cmd_status = ""
             For ind_str = 0 To UBound(routvbles)
                 routvbles(ind_str) = ""
@@ -349,7 +360,9 @@ Partial Public Class JunosExSim
 
         cmdfind = New OleDb.OleDbCommand(strsql, con)
         rsid = cmdfind.ExecuteReader
-        If rsid.HasRows Then
+        Dim blnEndFound As Boolean = rsid.HasRows
+        rsid.Close()
+        If blnEndFound Then
             cmd_status = ""
             For ind_str = 0 To UBound(routvbles)
                 routvbles(ind_str) = ""
@@ -398,7 +411,9 @@ Partial Public Class JunosExSim
 
         cmdfind = New OleDb.OleDbCommand(strsql, con)
         rsid = cmdfind.ExecuteReader
-        If rsid.HasRows Then
+        Dim blnEndFound As Boolean = rsid.HasRows
+        rsid.Close()
+        If blnEndFound Then
             cmd_status = ""
             For ind_str = 0 To UBound(routvbles)
                 routvbles(ind_str) = ""
