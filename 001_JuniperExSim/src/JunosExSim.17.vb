@@ -118,10 +118,10 @@ Partial Public Class JunosExSim
             reader.Close()
         ElseIf kount1 >= 2 Then
             ' Only for "rip" and "ospf" is a match against two or more children accepted. The rows
-            ' are read again and whichever row the reader returns first is used, because the query
-            ' has no ORDER BY. Any other word that matches several children is ambiguous.
+            ' are read again in command order, so the exact word comes first. Any other word that
+            ' matches several children is ambiguous.
             If partial_cmd = "rip" Or partial_cmd = "ospf" Then
-                comm = New OleDbCommand(nextlevel_cmds, con)
+                comm = New OleDbCommand(nextlevel_cmds & " ORDER BY commands2.command", con)
                 comm.Parameters.AddWithValue("@search", search_string)
                 reader = comm.ExecuteReader
                 reader.Read()

@@ -274,12 +274,11 @@ Partial Public Class JunosExSim
             check_commandin_secondlevel = anglebrac_checkfor_seclevel()
         ElseIf counter >= 2 Then
             ' An exact "rip" or "ospf" can also be the prefix of longer commands at this level, so
-            ' several rows may match. For these two words the first row the reader returns is used
-            ' instead of reporting ambiguity. No ORDER BY is given, so that row follows the
-            ' database's return order.
+            ' several rows may match. For these two words the first row in command order, the
+            ' exact word, is used instead of reporting ambiguity.
             If word_tocheck = "rip" Or word_tocheck = "ospf" Then
                 cmd_status = ""
-                cmd = New OleDbCommand(sql, con)
+                cmd = New OleDbCommand(sql & " ORDER BY commands2.command", con)
                 cmd.Parameters.AddWithValue("@command", cmdtyped)
                 data = cmd.ExecuteReader
                 data.Read()
