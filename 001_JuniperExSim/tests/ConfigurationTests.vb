@@ -86,8 +86,12 @@ Public Class ConfigurationTests
             c.Run("set interfaces vlan unit 20 family inet address 10.0.20.1/24")
             ' v40 is new: its row is inserted with the l3-interface value.
             c.Run("set vlans v40 l3-interface vlan.20")
+            ' A name longer than the Name column is shown in full, not refused.
+            c.Run("set vlans engineering-floor-3-lab vlan-id 30")
             c.Run("commit")
-            Assert.Matches("v20 +20 ", c.Run("run show vlans"))
+            Dim vlans As String = c.Run("run show vlans")
+            Assert.Matches("v20 +20 ", vlans)
+            Assert.Contains("engineering-floor-3-lab30", vlans)
             Dim conf As String = c.Run("run show configuration")
             Assert.Contains("description = sales", conf)
             Assert.Contains("mac-table-aging-time = 300", conf)
@@ -100,6 +104,7 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub SetPoe()
         Using c = Open("SW1")
+            Assert.Contains("syntax error, expecting <identifier>.", c.Run("set poe interface all maximum-power abc"))
             Assert.Contains("maximum-power = 10", c.Run("set poe interface all maximum-power 10") & c.Run("show"))
             c.Run("set poe interface all priority high")
             c.Run("set poe interface ge-0/0/2 maximum-power 12")
@@ -148,6 +153,10 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub SetProtocolsOspf()
         Using c = Open()
+            ' More OSPF interfaces than areas: the extra ones are listed under area 0.
+            c.Run("set protocols ospf area 0 interface ge-0/0/1")
+            c.Run("commit")
+            Assert.Contains("Router    *10.0.13.1", c.Run("run show ospf database"))
             Assert.Contains("interface ge-0/0/0", c.Run("set protocols ospf area 0 interface ge-0/0/0") & c.Run("show"))
             c.Run("set protocols ospf area 1 stub")
             Assert.Contains("Stub areas cannot act as transit areas", c.Run("set protocols ospf area 1 virtual-link neighbor-id 10.0.23.3 transit-area 1"))
@@ -211,7 +220,10 @@ Public Class ConfigurationTests
             c.Run("set routing-options autonomous-system 65010")
             c.Run("commit")
             Assert.Matches("10\.0\.50\.0 +255\.255\.255\.0 +10\.0\.12\.2 +static", c.Run("run show routing-options static route"))
-            Assert.Contains("autonomous-system 65010", c.Run("run show configuration"))
+            Dim conf As String = c.Run("run show configuration")
+            Assert.Contains("autonomous-system 65010", conf)
+            ' Every static route is shown, not only the lab's first.
+            Assert.Contains("route 10.0.50.0/24 next-hop 10.0.12.2", conf)
         End Using
     End Sub
 
@@ -355,6 +367,7 @@ Public Class ConfigurationTests
         Using c = Open()
             Dim before As String = WorkingFile()
             Assert.Contains("syntax error, expecting <identifier>.", c.Run("set interfaces ge-0/0/1 unit 0 family inet address 10.0.300.1/24"))
+            Assert.Contains("syntax error, expecting <identifier>.", c.Run("set interfaces ge-0/0/1 unit 0 family inet address 10.0.a.1/24"))
             Assert.Equal(before, WorkingFile())
             c.Run("commit")
             Assert.Matches("ge-0/0/1 +up +up +inet +10\.0\.13\.1 ", c.Run("run show interfaces terse"))

@@ -76,6 +76,7 @@ Public Class OperationalTests
             c.Type("^c")
             Assert.EndsWith("Trying 10.9.9.9" & vbCrLf & "% Destination unreachable; gateway or host down" & vbCrLf & "user@R1>", c.Run("ping 10.9.9.9"))
             Assert.Contains("Trying R9" & vbCrLf & "% Destination unreachable", c.Run("ping R9"))
+            Assert.Contains("syntax error, expecting <identifier>.", c.Run("ping 10..1.1"))
         End Using
     End Sub
 
