@@ -1,5 +1,5 @@
 #!/bin/bash
-# Makes a sample layout for a run of the launcher (ite.md 3.3-3.5), afresh each time:
+# Makes a sample layout for a run of the launcher, afresh each time:
 #  - two installed exams beside the exe, each with Registration.exe, uninst.exe, one .url and its
 #    exam program, all copies of the stand-in program stubs/StandInProgram;
 #  - the same stand-in as explorer.exe in the exe's folder (where Shell finds it when the launcher

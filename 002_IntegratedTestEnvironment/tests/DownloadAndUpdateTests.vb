@@ -4,13 +4,13 @@ Imports System.Net.Sockets
 Imports System.Threading.Tasks
 Imports Mono.Data.Sqlite
 
-' The jobs that reach outside programs and the update server (ite.md 4.1), against the local
+' The jobs that reach outside programs and the update server, against the local
 ' server stand-in and the stand-in program.
 <Collection("Launcher")>
 Public Class DownloadAndUpdateTests
 
     <Fact>
-    Public Sub J5_CheckUpdatesComparesTheServersVersionWithTheInstallers_NoUpdatesWhenTheServerIsAway()
+    Public Sub CheckUpdatesComparesTheServersVersionWithTheInstallers_NoUpdatesWhenTheServerIsAway()
         Using app As New Launcher()
             app.ClickInRow(app.Form.dynamicTable, "JN0-102", "Up")
             Assert.Equal("Updates Available: Updates available", app.Answer("OK"))
@@ -28,7 +28,7 @@ Public Class DownloadAndUpdateTests
     End Sub
 
     <Fact>
-    Public Sub J6_J7_J15_HomeLinksAndTheWebsiteLinkOpenThePageThroughTheShell()
+    Public Sub HomeLinksAndTheWebsiteLinkOpenThePageThroughTheShell()
         Using app As New Launcher()
             app.ClickInRow(app.Form.dynamicTable, "JN0-102", "Lnk")
             Assert.Equal("Home: You will be now directed to the home page for selected practice test", app.Answer("OK"))
@@ -44,7 +44,7 @@ Public Class DownloadAndUpdateTests
     End Sub
 
     <Fact>
-    Public Sub J8_DownloadAndInstallRunsTheDownloadedInstallerAndCloses()
+    Public Sub DownloadAndInstallRunsTheDownloadedInstallerAndCloses()
         Using app As New Launcher()
             app.ShowTab(1)
             app.ClickInRow(app.Form.dynamicTableTab2, "200-301", "In")
@@ -55,7 +55,7 @@ Public Class DownloadAndUpdateTests
     End Sub
 
     <Fact>
-    Public Sub J8_CancelStopsTheDownloadAndRemovesThePartFetched()
+    Public Sub CancelStopsTheDownloadAndRemovesThePartFetched()
         ' A server that sends the start of a long file and then nothing: the download waits until Cancel.
         Dim slow As New TcpListener(IPAddress.Loopback, 0)
         Dim release As New Threading.ManualResetEventSlim()
@@ -100,7 +100,7 @@ Public Class DownloadAndUpdateTests
     ' The launcher's own update ends with End, which ends the whole process: so the program runs
     ' on its own here, and xdotool clicks its windows (each control is an X window under Mono).
     <Fact>
-    Public Sub J9_NewVersionAvailableDownloadsAndRunsTheNewInstaller()
+    Public Sub NewVersionAvailableDownloadsAndRunsTheNewInstaller()
         Using launcher As Process = SampleLayout.Bash("exec mono IntegratedTestEnvironment.exe")
             For Each window As String In {"New Version Available!", "Yes", "OK"}
                 Using click As Process = SampleLayout.Bash("timeout 20 xdotool search --sync --onlyvisible --name '^" & window & "$' mousemove --window %1 4 4 click 1")
@@ -113,7 +113,7 @@ Public Class DownloadAndUpdateTests
     End Sub
 
     <Fact>
-    Public Sub J13_UninstallEntryHandsTheCodeToWindowsInstallerWithoutAWindow()
+    Public Sub UninstallEntryHandsTheCodeToWindowsInstallerWithoutAWindow()
         SampleLayout.StartedPrograms()
         Using launcher As Process = SampleLayout.Bash("exec mono IntegratedTestEnvironment.exe /u={1B2C3D4E-0000-1111-2222-333344445555}")
             Assert.True(launcher.WaitForExit(20000))

@@ -1,12 +1,12 @@
 Imports System.IO
 Imports Mono.Data.Sqlite
 
-' The launcher's jobs, each from the program's start on the sample layout (ite.md 4.1).
+' The launcher's jobs, each from the program's start on the sample layout.
 <Collection("Launcher")>
 Public Class LauncherTests
 
     <Fact>
-    Public Sub J1_InstalledExamsAreListedUnderTheirGroupsWithTheirButtons()
+    Public Sub InstalledExamsAreListedUnderTheirGroupsWithTheirButtons()
         Using app As New Launcher()
             Dim table As TableLayoutPanel = app.Form.dynamicTable
             Assert.Equal({"JN0-102", "JNCIA Exam Sim W/ Network Sim", "Start Exam", "UnInstall", "Check Updates", "Home"}, app.Row(table, app.RowOf(table, "Juniper") + 1))
@@ -15,7 +15,7 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
-    Public Sub J2_AvailableExamsAreListedWithTheInstalledOnesDisabledAndBrown()
+    Public Sub AvailableExamsAreListedWithTheInstalledOnesDisabledAndBrown()
         Using app As New Launcher()
             Dim table As TableLayoutPanel = app.Form.dynamicTableTab2
             Dim cisco As Integer = app.RowOf(table, "Cisco")
@@ -30,7 +30,7 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
-    Public Sub J3_StartExamRefusesAnActivatedExamAndRunsTheRegistrationOfAnotherWhileHidden()
+    Public Sub StartExamRefusesAnActivatedExamAndRunsTheRegistrationOfAnotherWhileHidden()
         Using app As New Launcher()
             app.ClickInRow(app.Form.dynamicTable, "JN0-102", "In")
             Assert.Equal("IntegratedTestEnvironment: Activation key error", app.Answer("OK"))
@@ -44,7 +44,7 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
-    Public Sub J4_UnInstallAsksThenRunsTheUninstallerAndMarksTheExamNotInstalled()
+    Public Sub UnInstallAsksThenRunsTheUninstallerAndMarksTheExamNotInstalled()
         Using app As New Launcher()
             app.ClickInRow(app.Form.dynamicTable, "SY0-301", "Un")
             Assert.Equal("Uninstall Exam: Do you want to uninstall this exam from your computer?", app.Answer("Yes"))
@@ -64,7 +64,7 @@ Public Class LauncherTests
     End Function
 
     <Fact>
-    Public Sub J10_AboutShowsTheProductAndItsVersion()
+    Public Sub AboutShowsTheProductAndItsVersion()
         Using app As New Launcher()
             app.ClickMenu("mnuAbout")
             Dim about As Form = app.OpenForm("frmAbout")
@@ -75,7 +75,7 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
-    Public Sub J12_ExitFileExitAndTheCloseBoxEndTheProgramAndDeleteTheDataFile()
+    Public Sub ExitFileExitAndTheCloseBoxEndTheProgramAndDeleteTheDataFile()
         Dim dataFile As String = Path.Combine(SampleLayout.Setup, "User/DataFile.txt")
         For Each way As Action(Of Launcher) In {Sub(a As Launcher) a.Click("cmdExit"), Sub(a As Launcher) a.ClickMenu("mnuExit"), Sub(a As Launcher) a.Act(Sub() a.Form.Close())}
             Using app As New Launcher()
@@ -88,7 +88,7 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
-    Public Sub J14_TheWindowComesBackWherePlacedAndAsLargeAsItWasWhenClosed()
+    Public Sub TheWindowComesBackWherePlacedAndAsLargeAsItWasWhenClosed()
         Dim bounds As New Rectangle(70, 40, 1111, 777)
         Using app As New Launcher()
             app.OnUi(Sub() app.Form.Bounds = bounds)
