@@ -2,7 +2,7 @@
 # Starts the launcher as a user would, on a fresh sample layout (sample-layout.sh): builds it and
 # the stand-in program, serves the update server's stand-in on 127.0.0.1:8765 while it runs, and
 # starts it from its own folder with MONO_IOMAP=all. Arguments go to the launcher (e.g. /u=<code>).
-# Needs a display (xvfb-run -a bash 002_IntegratedTestEnvironment/run.sh) and root (/usr/share, /msiexec.exe).
+# Needs a display (xvfb-run -a bash IntegratedTestEnvironment/run.sh) and root (/usr/share, /msiexec.exe).
 set -e
 here=$(cd "$(dirname "$0")" && pwd)
 dotnet build "$here/../stubs/StandInProgram/StandInProgram.vbproj" -v q -nologo >/dev/null
