@@ -541,8 +541,6 @@ Public Class frmITE
         Dim CurVER As String = ""
         Dim url As String = ""
         Dim fileN As String = ""
-        Dim Latestchecker As String = ""
-        Dim Curchecker As String = ""
         Dim XmlUrl As String = My.Settings.ExamUpdatesUrl
         fileN = App_path1() & "\productinfo2.xml"
         Dim product1 As String = ExamNum
@@ -577,8 +575,6 @@ Public Class frmITE
 
         Dim strArrLatestver() As String = Split(Trim(LatestVER), ".")
         Dim strArrCurver() As String = Split(Trim(CurrVer), ".")
-        Curchecker = Trim(strArrLatestver(0)) & Trim(strArrLatestver(1)) & Trim(strArrLatestver(2)) & Trim("0")
-        Latestchecker = Trim(strArrCurver(0)) & Trim(strArrCurver(1)) & Trim(strArrCurver(2)) & Trim(strArrCurver(3))
         If New Version(CInt(Trim(strArrLatestver(0))), CInt(Trim(strArrLatestver(1))), CInt(Trim(strArrLatestver(2))), 0) > New Version(CInt(Trim(strArrCurver(0))), CInt(Trim(strArrCurver(1))), CInt(Trim(strArrCurver(2))), CInt(Trim(strArrCurver(3)))) Then
             MsgBox("Updates available", MsgBoxStyle.OkOnly, "Updates Available")
 
@@ -1030,13 +1026,9 @@ Public Class frmITE
 
                     File.Delete(path)
                 End If
-                Dim strNewVer As String = ""
-                Dim strLatestVer As String = ""
 
                 Dim strArrLatestver() As String = Split(Trim(vVersion), ".")
                 Dim strArrCurver() As String = Split(Trim(strCurrVer), ".")
-                strNewVer = Trim(strArrLatestver(0)) & Trim(strArrLatestver(1)) & Trim(strArrLatestver(2)) & Trim(strArrLatestver(3))
-                strLatestVer = Trim(strArrCurver(0)) & Trim(strArrCurver(1)) & Trim(strArrCurver(2)) & Trim(strArrCurver(3))
                 If New Version(CInt(Trim(strArrLatestver(0))), CInt(Trim(strArrLatestver(1))), CInt(Trim(strArrLatestver(2))), CInt(Trim(strArrLatestver(3)))) > New Version(CInt(Trim(strArrCurver(0))), CInt(Trim(strArrCurver(1))), CInt(Trim(strArrCurver(2))), CInt(Trim(strArrCurver(3)))) Then
                     Label1.Visible = True
                     DwLinkForITE = Trim(vUrl)
