@@ -865,19 +865,19 @@ Public Class frmITE
 
         End While
         reader.Close()
-        Dim myIntelCore2 As New List(Of String)
+        Dim examGroups As New List(Of String)
         Dim sql As String = "Select DISTINCT Group from ExamInfo"
         Dim cmd As New OleDbCommand(sql, Conn)
 
         Dim myReader As OleDbDataReader = cmd.ExecuteReader()
         While myReader.Read()
-            myIntelCore2.Add(myReader.Item(0))
+            examGroups.Add(myReader.Item(0))
         End While
         myReader.Close()
         Dim myRWCount As Integer = 0
-        CreateTable(NumOfExams + myIntelCore2.Count)
-        For LineCount = 0 To myIntelCore2.Count - 1
-            CreateLabelGrp1(myIntelCore2.Item(LineCount), myRWCount)
+        CreateTable(NumOfExams + examGroups.Count)
+        For LineCount = 0 To examGroups.Count - 1
+            CreateLabelGrp1(examGroups.Item(LineCount), myRWCount)
             Dim sql1 As String = "Select * from ExamInfo"
             Dim Titles As Integer
             Dim Productnm1 As String = ""
@@ -896,7 +896,7 @@ Public Class frmITE
                 UnIns1 = myReader1.Item(4)
                 Home1 = myReader1.Item(5)
                 grp1 = myReader1.Item(6)
-                If grp1 = myIntelCore2.Item(LineCount) Then
+                If grp1 = examGroups.Item(LineCount) Then
                     myRWCount = myRWCount + 1
                     CreateRadioButton(Productnm1, myRWCount)
                     CreateLabel(Link1, myRWCount)
