@@ -211,9 +211,9 @@ Partial Public Class JunosExSim
         Dim dms_cmd As OleDbCommand
         Dim dms_reader As OleDbDataReader
         Dim active_interface As String
-        Dim neighbor_intrf As String
-        Dim hold_time As String
-        Dim final_dev_num As String
+        Dim neighbor_device As String
+        Dim neighbor_address As String
+        Dim neighbor_interface As String
         Dim neigh_loop_back_addr As String = ""
         Dim devicenumber_cd As Integer
         Dim output_string As String = ""
@@ -224,28 +224,28 @@ Partial Public Class JunosExSim
         device_table = "Address           Interface   Label space ID    Hold time" & vbCrLf
 
         ' Columns are read by position (0 interface, 4 neighbor device, 5 neighbor interface, 6
-        ' hold time), so the select * depends on the table's column order.
+        ' neighbor address), so the select * depends on the table's column order.
         dms_cmd = New OleDbCommand("select * from interface_details_pmt where dev_num=" & devicenumber_cd, con)
         dms_reader = dms_cmd.ExecuteReader()
         While dms_reader.Read()
             active_interface = dms_reader(0)
             If (checkmplsenabledonthedevice(devicenumber_cd, active_interface)) Then
-                neighbor_intrf = dms_reader(4)
-                neigh_loop_back_addr = fetch_loopbackaddressofthe_negdevice(neighbor_intrf)
+                neighbor_device = dms_reader(4)
+                neigh_loop_back_addr = fetch_loopbackaddressofthe_negdevice(neighbor_device)
                 ' The placeholder is padded to exactly 18 characters, so the padding added below
                 ' is zero for it.
                 If neigh_loop_back_addr = "" Then neigh_loop_back_addr = "UA                "
 
-                final_dev_num = dms_reader(5)
-                hold_time = dms_reader(6)
-                neigh_dev_num = function_toretdevicenumber(neighbor_intrf)
+                neighbor_interface = dms_reader(5)
+                neighbor_address = dms_reader(6)
+                neigh_dev_num = function_toretdevicenumber(neighbor_device)
                 ' A neighbor line is written only when MPLS is enabled on both ends: this device's
                 ' interface and the neighbor's interface on the neighbor device.
-                If (checkmplsenabledonthedevice(neigh_dev_num, final_dev_num)) Then
+                If (checkmplsenabledonthedevice(neigh_dev_num, neighbor_interface)) Then
                     ' Columns are padded to 18, 12 and 18 characters. A value longer than its
                     ' width gives Space a negative count, which throws. Rows are appended in read
                     ' order.
-                    local_string = output_string & hold_time & Space(18 - Len(hold_time)) & active_interface & Space(12 - Len(active_interface)) & neigh_loop_back_addr & Space(18 - Len(neigh_loop_back_addr)) & "-" & vbCrLf
+                    local_string = output_string & neighbor_address & Space(18 - Len(neighbor_address)) & active_interface & Space(12 - Len(active_interface)) & neigh_loop_back_addr & Space(18 - Len(neigh_loop_back_addr)) & "-" & vbCrLf
                     output_string = local_string
                 End If
             End If
