@@ -423,34 +423,34 @@ Partial Public Class JunosExSim
     End Sub
 
     Private Sub save_routingoption_asnumtofile()
-        Dim down_holdtime As Integer
+        Dim as_number As Integer
         Dim iFile As Integer = FreeFile()
-        Dim devname As String = ""
-        Dim devip As String = ""
+        Dim routing_options As String = ""
+        Dim router_id As String = ""
         Dim devnumber As Integer
 
         devnumber = function_toretdevicenumber(modsim.system_device)
-        Dim holdcmd As New OleDbCommand("select * from BGP_details_temp where dev_num=" & devnumber & "", con)
-        Dim holdreader As OleDbDataReader = holdcmd.ExecuteReader()
-        If holdreader.HasRows Then
-            holdreader.Read()
+        Dim bgpcmd As New OleDbCommand("select * from BGP_details_temp where dev_num=" & devnumber & "", con)
+        Dim bgpreader As OleDbDataReader = bgpcmd.ExecuteReader()
+        If bgpreader.HasRows Then
+            bgpreader.Read()
             ' Column 0 is written out as the autonomous-system number and column 1 as the router
             ' id; "UA" in column 1 means no router id is written.
-            down_holdtime = holdreader(0)
-            devip = holdreader(1)
+            as_number = bgpreader(0)
+            router_id = bgpreader(1)
         End If
-        holdreader.Close()
-        ' With no matching row the number stays 0 and devip stays "", which is not "UA". When the
-        ' number is 0 and devip is "UA", devname stays empty and a blank line is written.
-        If down_holdtime <> 0 And devip = "UA" Then
-            devname = "     " + "routing-options{" + vbNewLine + Space(10) + "autonomous-system " & down_holdtime & vbNewLine + Space(5) + "}"
-        ElseIf down_holdtime <> 0 And devip <> "UA" Then
-            devname = "     " + "routing-options{" + vbNewLine + Space(10) + "autonomous-system " & down_holdtime & vbNewLine + Space(10) + "router-id " + devip + vbNewLine + Space(5) + "}"
-        ElseIf down_holdtime = 0 And devip <> "UA" Then
-            devname = "     " + "routing-options{" + vbNewLine + Space(10) + "router-id " + devip + vbNewLine + Space(5) + "}"
+        bgpreader.Close()
+        ' With no matching row the number stays 0 and router_id stays "", which is not "UA". When the
+        ' number is 0 and router_id is "UA", routing_options stays empty and a blank line is written.
+        If as_number <> 0 And router_id = "UA" Then
+            routing_options = "     " + "routing-options{" + vbNewLine + Space(10) + "autonomous-system " & as_number & vbNewLine + Space(5) + "}"
+        ElseIf as_number <> 0 And router_id <> "UA" Then
+            routing_options = "     " + "routing-options{" + vbNewLine + Space(10) + "autonomous-system " & as_number & vbNewLine + Space(10) + "router-id " + router_id + vbNewLine + Space(5) + "}"
+        ElseIf as_number = 0 And router_id <> "UA" Then
+            routing_options = "     " + "routing-options{" + vbNewLine + Space(10) + "router-id " + router_id + vbNewLine + Space(5) + "}"
         End If
         FileOpen(iFile, gstrpath + "\config_stmt.txt", OpenMode.Output)
-        PrintLine(iFile, devname)
+        PrintLine(iFile, routing_options)
         FileClose(iFile)
     End Sub
 
