@@ -57,15 +57,9 @@ Module modsim
     ''' gstrpath\junos_cmds.mdb.
     ''' </summary>
     Public Sub procto_accdatabase()
-        Try
-
-            'Create connection to data access database
-            con = New OleDbConnection("provider=microsoft.jet.oledb.4.0;Data Source=" & gstrpath & "\junos_cmds.mdb;Persist Security Info=True;Jet OLEDB:Database Password=YOUR_DB_PASSWORD")
-            con.Open()
-
-        Catch ex As System.Exception
-            Throw
-        End Try
+        'Create connection to data access database
+        con = New OleDbConnection("provider=microsoft.jet.oledb.4.0;Data Source=" & gstrpath & "\junos_cmds.mdb;Persist Security Info=True;Jet OLEDB:Database Password=YOUR_DB_PASSWORD")
+        con.Open()
     End Sub
 
     ''' <summary>
