@@ -310,7 +310,7 @@ Partial Public Class JunosExSim
     End Function
 
     ''' <summary>
-    ''' Lists every row of static_routes_pmt, with no filter by device. Returns an empty string when
+    ''' Lists the rows of static_routes_pmt that belong to this device. Returns an empty string when
     ''' there are none.
     ''' </summary>
     Private Function functo_retstaticroute_det() As String
@@ -318,7 +318,8 @@ Partial Public Class JunosExSim
         Dim summary_cmd As OleDbCommand
         Dim peer_rdr As OleDbDataReader
         functo_retstaticroute_det = ""
-        summary_cmd = New OleDbCommand("select * from static_routes_pmt", con)
+        summary_cmd = New OleDbCommand("select static_routes_pmt.* from static_routes_pmt inner join dev_names on static_routes_pmt.dev_num = dev_names.dev_num where dev_names.dev_name = ?", con)
+        summary_cmd.Parameters.AddWithValue("?", system_device)
         peer_rdr = summary_cmd.ExecuteReader()
         Dim next_hop_fordest As String
         While peer_rdr.Read()

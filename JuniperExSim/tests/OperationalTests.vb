@@ -95,6 +95,8 @@ Public Class OperationalTests
         Using c = SimConsole.OnLab()
             Assert.EndsWith("Connected to R2." & vbCrLf & "user@R2>", c.Run("telnet R2"))
             Assert.Contains("1 users", c.Run("show system users"))
+            ' R2 has no static route: R1's route is not listed under R2.
+            Assert.DoesNotContain("10.0.23.0", c.Run("show routing-options static route"))
             ' The remote device's model answers: the PIC report exists only for the M7i.
             Assert.Contains("PIC fpc slot 1 pic slot 3 information:", c.Run("show chassis pic pic-slot 3 fpc-slot 1"))
             Assert.EndsWith("Connection closed." & vbCrLf & "user@R1>", c.Run("quit"))
