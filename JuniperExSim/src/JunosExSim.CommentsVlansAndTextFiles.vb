@@ -86,9 +86,9 @@ Partial Public Class JunosExSim
                                 pres_hirarchy = pres_hirarchy & " " & parsedbuf(incvar)
                             Next
                         End If
-                        ' Descends only while the new path is contained in the target path and no
-                        ' unrelated block is open (addend = 0).
-                        If Not InStr(cmd_hirarchy, pres_hirarchy) = 0 And addend = 0 Then
+                        ' Descends only while the new path is a whole-word prefix of the target path
+                        ' and no unrelated block is open (addend = 0).
+                        If InStr(cmd_hirarchy & " ", pres_hirarchy & " ") = 1 And addend = 0 Then
                             last_hirarchy = pres_hirarchy
                             ' The match is case-insensitive. Only an exact path match starts the
                             ' search for the target line.

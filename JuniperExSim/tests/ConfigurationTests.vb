@@ -8,8 +8,8 @@ Public Class ConfigurationTests
 
     ' The session of the example after Lab > Load lab > lab1.jcf; another device is chosen as in
     ' Network diagram > select and exit. Then "configure".
-    Private Shared Function Open(Optional device As String = "R1") As SimConsole
-        Dim c = SimConsole.OnLab()
+    Private Shared Function Open(Optional device As String = "R1", Optional lab As String = "lab1.jcf") As SimConsole
+        Dim c = SimConsole.OnLab(lab)
         If device <> "R1" Then
             c.Diagram(Sub(diagram)
                           diagram.Controls.Find("CboDevicelist", True)(0).Text = device
@@ -300,6 +300,16 @@ Public Class ConfigurationTests
             Assert.Contains("Begin R1" & vbCrLf & "     ""top""" & vbCrLf & "     Begin system", conf)
             Assert.Contains("          ""inner""" & vbCrLf & "          Begin root-authentication", conf)
             Assert.Contains("Begin R2", conf)
+        End Using
+        ' A lab whose switch has ge-0/0/10 after ge-0/0/1: the comment goes into ge-0/0/10.
+        For Each ext As String In {".jcf", ".tbl"}
+            File.WriteAllText(Path.Combine("userconf_files", "lab10" & ext), File.ReadAllText(Path.Combine("userconf_files", "lab1" & ext)).Replace("ge-0/0/2", "ge-0/0/10"))
+        Next
+        File.Copy(Path.Combine("userconf_files", "lab1.jpg"), Path.Combine("userconf_files", "lab10.jpg"), True)
+        Using c = Open("SW1", "lab10.jcf")
+            c.Run("edit interfaces ge-0/0/10")
+            XEnter(c, "annotate unit 0 ", """ten""")
+            Assert.Matches("Begin ge-0/0/10(\r\n +[a-z-]+ = \w+)*\r\n +""ten""\r\n +Begin unit 0", WorkingFile())
         End Using
     End Sub
 

@@ -32,9 +32,9 @@ Public Class SimConsole
     End Sub
 
     ''' <summary>The example's session after Lab > Load lab > lab1.jcf and Enter: the prompt of R1.</summary>
-    Public Shared Function OnLab() As SimConsole
+    Public Shared Function OnLab(Optional lab As String = "lab1.jcf") As SimConsole
         Dim c As New SimConsole
-        c.Sim.load_configfile("lab1.jcf")
+        c.Sim.load_configfile(lab)
         c.Type("~")
         Return c
     End Function
