@@ -197,9 +197,7 @@ Partial Public Class JunosExSim
                 Do While Not (EOF(infile))
                     inputline = LineInput(infile)
                     str_inputline = Trim(inputline)
-                    ' inscommentline is still empty here, so a blank line inside the device block
-                    ' also counts as a match.
-                    If str_inputline = ("Begin " & search_string) Or str_inputline = inscommentline Then
+                    If str_inputline = ("Begin " & search_string) Then
                         cmd_status = ""
                         strbuf11 = InStr(inputline, str_inputline)
                         inputline = Space(strbuf11 - 1)

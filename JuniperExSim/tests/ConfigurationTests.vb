@@ -301,12 +301,15 @@ Public Class ConfigurationTests
             Assert.Contains("          ""inner""" & vbCrLf & "          Begin root-authentication", conf)
             Assert.Contains("Begin R2", conf)
         End Using
-        ' A lab whose switch has ge-0/0/10 after ge-0/0/1: the comment goes into ge-0/0/10.
+        ' A lab whose switch block opens with a blank line and has ge-0/0/10 after ge-0/0/1: the
+        ' comments go above system and into ge-0/0/10.
         For Each ext As String In {".jcf", ".tbl"}
-            File.WriteAllText(Path.Combine("userconf_files", "lab10" & ext), File.ReadAllText(Path.Combine("userconf_files", "lab1" & ext)).Replace("ge-0/0/2", "ge-0/0/10"))
+            File.WriteAllText(Path.Combine("userconf_files", "lab10" & ext), File.ReadAllText(Path.Combine("userconf_files", "lab1" & ext)).Replace("ge-0/0/2", "ge-0/0/10").Replace("Begin SW1" & vbCrLf, "Begin SW1" & vbCrLf & vbCrLf))
         Next
         File.Copy(Path.Combine("userconf_files", "lab1.jpg"), Path.Combine("userconf_files", "lab10.jpg"), True)
         Using c = Open("SW1", "lab10.jcf")
+            XEnter(c, "annotate system ", """top""")
+            Assert.Contains("Begin SW1" & vbCrLf & vbCrLf & "     ""top""" & vbCrLf & "     Begin system", WorkingFile())
             c.Run("edit interfaces ge-0/0/10")
             XEnter(c, "annotate unit 0 ", """ten""")
             Assert.Matches("Begin ge-0/0/10(\r\n +[a-z-]+ = \w+)*\r\n +""ten""\r\n +Begin unit 0", WorkingFile())
